@@ -47,9 +47,8 @@ Partial Friend Class FilterDesign_c
         ' handlers. Routines that test the flag, such as DisplayFilterSpec, return at once until
         ' it is set True again.
         EnableEvents = False
-        ' Must run first, because the lines below read SelectedFilterType, SelectedFilterNumber
-        ' and Selected_Fs, which it sets.
-        Local_Initialize()
+        ' The lines below read SelectedFilterType, SelectedFilterNumber and Selected_Fs, which
+        ' Local_Initialize set in the constructor.
         CMD_OK.Visible = True
         HelpUpDown.Visible = False
         HelpUpDown.Minimum = 1

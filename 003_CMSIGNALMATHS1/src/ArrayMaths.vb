@@ -1917,4 +1917,80 @@ Public Class ArrayMaths
         ComplexNumber.imag = Imag
     End Function
 
+    ''' <summary>
+    ''' Gives Array1 room for columns 0..EndIndex (rows StartRow..EndRow are kept, EndRow -1 for the
+    ''' last row) and sets its header. Samples already held stay unless Flags has arf_Clear.
+    ''' </summary>
+    Public Shared Sub AllocateArray(ByRef Array1 As SignalArray_t, StartIndex As Integer, EndIndex As Integer,
+                                    StartRow As Integer, EndRow As Integer, Fs As Double, Samples As Integer,
+                                    Name As String, Flags As Integer, Scale As Double, SamplesType As SamplesType_t)
+        Dim Ind_t, Row As Integer
+        If Array1 Is Nothing Then Array1 = New SignalArray_t(EndIndex + 1, Name)
+        If Array1.Signal.GetLength(1) < EndIndex + 1 Then
+            Dim Signal As Double(,) = CType(Array1.Signal, Double(,))
+            ReDim Preserve Signal(Signal.GetLength(0) - 1, EndIndex)
+            Array1.Signal = Signal
+        End If
+        If EndRow < 0 Then EndRow = Array1.Signal.GetLength(0) - 1
+        For Row = 0 To Array1.Signal.GetLength(0) - 1
+            For Ind_t = 0 To Array1.Signal.GetLength(1) - 1
+                If (Flags And ManifestConstants.arf_Clear) <> 0 Or Row < StartRow Or Row > EndRow Or
+                   Ind_t < StartIndex Or Ind_t > EndIndex Or (Row = 1 And SamplesType = SamplesType_t.Treal) Then
+                    Array1.Signal(Row, Ind_t) = 0.0#
+                End If
+            Next
+        Next
+        Array1.Name = Name
+        Array1.Fs = Fs
+        Array1.Samples = Math.Min(Samples, EndIndex + 1)
+        If Array1.Samples > 0 Then Array1.Fbin = Fs / Array1.Samples
+        Array1.Flags = Flags
+        Array1.Scale = Scale
+        If (Flags And ManifestConstants.arf_AC) <> 0 And Array1.Samples > 0 Then
+            Dim Maths As New ArrayMaths
+            Maths.SignalRemoveDC(Array1)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Copies samples SourceOffset+StartIndex .. SourceOffset+EndIndex of Source to Destination
+    ''' from DestinationIndex on; Source and Destination may be the same array. Returns the count.
+    ''' </summary>
+    Public Function CopyArrayToArray(ByRef Source As SignalArray_t, StartIndex As Integer, EndIndex As Integer,
+                                     ByRef Destination As SignalArray_t, DestinationIndex As Integer, SourceOffset As Integer) As Integer
+        Dim Ind_t, Row As Integer
+        Dim Count As Integer = Shortest(EndIndex - StartIndex + 1, Source.Signal.GetLength(1) - SourceOffset - StartIndex,
+                                        Destination.Signal.GetLength(1) - DestinationIndex)
+        If Count <= 0 Then Return 0
+        Dim Temp(Source.Signal.GetLength(0) - 1, Count - 1) As Double
+        For Row = 0 To Shortest(Source.Signal.GetLength(0), Destination.Signal.GetLength(0)) - 1
+            For Ind_t = 0 To Count - 1
+                Temp(Row, Ind_t) = Source.Signal(Row, SourceOffset + StartIndex + Ind_t)
+            Next
+            For Ind_t = 0 To Count - 1
+                Destination.Signal(Row, DestinationIndex + Ind_t) = Temp(Row, Ind_t)
+            Next
+        Next
+        Return Count
+    End Function
+
+    ''' <summary>
+    ''' FFT of the time signal Time into FFTarray over the largest power of two samples that Time
+    ''' holds (at most MaxSamples). FFTarray gets Fbin = Fs / N and the FFT type.
+    ''' </summary>
+    Public Function FFT_T(ByRef Time As SignalArray_t, MaxSamples As Integer, ByRef FFTarray As SignalArray_t,
+                          Direction As AliasDirection_t) As Integer
+        Dim Log2n As Integer = 0
+        Dim Samples As Integer = Shortest(Time.Samples, MaxSamples)
+        While (2 << Log2n) <= Samples
+            Log2n += 1
+        End While
+        If Samples < 2 Then Return 0
+        AllocateArray(FFTarray, 0, (1 << Log2n) - 1, 0, -1, Time.Fs, 1 << Log2n, FFTarray.Name, FFTarray.Flags, FFTarray.Scale, SamplesType_t.Tcomplex)
+        CopyArrayToArray(Time, 0, FFTarray.Samples - 1, FFTarray, 0, 0)
+        Dim Fourier As New DORRODEX.Spectral_Windows
+        FFT_T = Fourier.FFT(FFTarray.Signal, Log2n * Direction)
+        FFTarray.Type = ArrayType.FFT
+    End Function
+
 End Class

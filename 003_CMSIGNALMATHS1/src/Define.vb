@@ -80,6 +80,21 @@ Public Class Define
     IGNORE_DB = 2 ^ 15
   End Enum
 
+  ''' <summary>
+  ''' Control bits of the polar conversions (callers pass YaxisDB And 64 for dB, 16384 to
+  ''' normalise); a set RADIANS_OR_DEGREES bit keeps the phase in radians.
+  ''' </summary>
+  Public Const COMPLEX_BIT_LOG As Integer = ArrayFlags.MAG_IS_DB
+  Public Const COMPLEX_BIT_NORMALISED As Integer = ArrayFlags.NORMALIZE
+  Public Const RADIANS_OR_DEGREES As Integer = ArrayFlags.PHA_IS_DEG
+
+  ''' <summary>
+  ''' Row selection bits of CopyArrayRows: 1 real, 2 imaginary, 4 data.
+  ''' </summary>
+  Public Const COLOUMN_BIT_REAL As Integer = 1
+  Public Const COLOUMN_BIT_IMAG As Integer = 2
+  Public Const COLOUMN_BIT_DATA As Integer = 4
+
   Public Enum ArrayType As Integer
     ANY
     TIME
@@ -91,6 +106,18 @@ Public Class Define
     MAG_MAG
     FREQ_DATA
     TYPE_END
+  End Enum
+
+  ''' <summary>
+  ''' The same array kinds under the names the RMC code uses; the numbers are ArrayType's.
+  ''' </summary>
+  Public Enum SignalType As Integer
+    Unknown = ArrayType.ANY
+    Time = ArrayType.TIME
+    Frequency = ArrayType.FREQ
+    Frequency_Polar = ArrayType.MAG
+    FFT = ArrayType.FFT
+    FFT_Polar = ArrayType.MAG_FFT
   End Enum
 
 
@@ -108,3 +135,38 @@ Public Class Define
   End Enum
 
 End Class
+
+''' <summary>
+''' Allocation flags of ArrayMaths.AllocateArray, above the ArrayFlags bits: arf_Clear zeroes the
+''' samples, arf_AC removes their mean, arf_Semi marks a single sided spectrum.
+''' </summary>
+Public Enum ManifestConstants As Integer
+  arf_AC = 2 ^ 16
+  arf_Clear = 2 ^ 17
+  arf_Semi = 2 ^ 18
+End Enum
+
+''' <summary>
+''' Treal keeps only row 0 of an allocated array; Tcomplex keeps rows 0 and 1.
+''' </summary>
+Public Enum SamplesType_t As Integer
+  Treal
+  Tcomplex
+End Enum
+
+''' <summary>
+''' Direction of ArrayMaths.FFT_T: time (minus exponent) to frequency.
+''' </summary>
+Public Enum AliasDirection_t As Integer
+  MinusToPlus = 1
+End Enum
+
+Public Class ExtractArray_t
+End Class
+
+Public Module ArrayLimits
+  ''' <summary>
+  ''' Largest number of samples FFT_T transforms.
+  ''' </summary>
+  Public Const DMAX As Integer = Define.MAX_SIZE
+End Module

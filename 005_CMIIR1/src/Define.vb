@@ -52,6 +52,15 @@ Public Class Define
     '
     Public Const INFINITY = 1.0E+22
     '
+    ''' <summary>
+    ''' Row indexes of the 3-row frequency arrays: 0 real, 1 imaginary, 2 frequency.
+    ''' </summary>
+    Public Enum COMPLEX
+        Real
+        Imag
+        Freq
+    End Enum
+    '
     '*** IIR FILTER ***
     '
     Enum SPEC
@@ -72,6 +81,21 @@ Public Class Define
         SHELVING
         COEFFICIENT
         END_FILTER_TYPE
+        ''' <summary>
+        ''' The filter-design panel's names for the same types: the boxes it enables for each name
+        ''' are the parameters CalculateIIR reads for that type. Unknown marks a filter with no spec.
+        ''' </summary>
+        PreAmpGain = FLAT
+        ShelfHi = PEAKING
+        LowPassLx = RESONATOR
+        HighPassLx = ALLPASS
+        ShelfLo = SHELVING
+        Biquad = COEFFICIENT
+        Unknown = -1
+    End Enum
+
+    Enum SetFilterType As Short
+        PEAK = FilterType.PEAKING
     End Enum
 
     Structure Filter_Spec

@@ -1,0 +1,16 @@
+''' <summary>
+''' The host's part: make the simulator, show its filter-design panel and run the message loop
+''' until the panel is hidden or closed. Arguments: a configuration file and one command line.
+''' </summary>
+Module Program
+    Sub Main(ByVal Args() As String)
+        Dim DSP As New QUAREZO.DSPSIM(48000, 48000)
+        If Args.Length > 0 Then Console.WriteLine("Configuration loaded: " & DSP.LoadConfigurationFile(Args(0)))
+        If Args.Length > 1 Then Console.WriteLine("Command executed: " & DSP.Command(Args(1)))
+        Console.WriteLine(DSP.GetStatus())
+        Dim Panel As Form = DSP.GetFilterObject()
+        AddHandler Panel.VisibleChanged, Sub(sender, e) If Not Panel.Visible Then Application.ExitThread()
+        DSP.DisplayFilterDesignPanel(True)
+        Application.Run()
+    End Sub
+End Module
