@@ -623,7 +623,8 @@ Public Class DSPSIM
         'This subroutine scales the coefficients for the FilterNumber
         'specified.
         'returns true if scaling did occur, return false if don't
-        Return DSPform.ScaleFilterCoefficients(FilterNumber) <> 0
+        Dim Scale As Double = DSPform.ScaleFilterCoefficients(FilterNumber)
+        Return Scale > 0 And Scale <> 1
     End Function
 
     Public Function FilterGainAdjustCheck(ByVal FilterNumber As Integer, ByVal Gain_DB As Double) As Double
@@ -782,7 +783,7 @@ Public Class DSPSIM
 
     Public Function GetToneControlResponse(ByRef TC As ToneControl_t, ByRef Array1(,) As Double, ByVal YaxisDB As Boolean) As Integer
 
-        FilterDesign_c.MyTC.Get_Tone_Control(TC, Array1)
+        Return FilterDesign_c.MyTC.Get_Tone_Control(TC, Array1)
 
     End Function
 
@@ -918,8 +919,8 @@ Public Class DSPSIM
     Public Function GetWavInfo(ByVal FileName As String, ByRef WH As WaveFileHeader_t) As Integer
         If System.IO.File.Exists(FileName) Then
 
-            ' Same header call divided by BlockAlign as in ReadWavFile. A missing file returns 0.
-            Return FilterDesign_c.Wav.ReadWaveHeaderFromFile(FileName, WH) / WH.BlockAlign
+            ' The header call already gives frames (data bytes / BlockAlign). A missing file returns 0.
+            Return FilterDesign_c.Wav.ReadWaveHeaderFromFile(FileName, WH)
         Else
             Return 0
         End If
@@ -935,7 +936,7 @@ Public Class DSPSIM
         ' DSP parameters are read only after the RMC parameters load successfully.
         If ReadParametersFile Then ' try load DSP file
             'reads the file and configures the DSP and related parameters
-            If DSPform.Read_DSP_Parameters(FileName) = 0 Then ReadParametersFile = True
+            ReadParametersFile = DSPform.Read_DSP_Parameters(FileName) = 0
         End If
     End Function
 
@@ -957,7 +958,7 @@ Public Class DSPSIM
 
     Public Function ReadRMC_Parameters(ByVal FileName As String) As Boolean
 
-        FilterDesign_c.MyRMC.LoadRMCparametersFromFile(FileName)
+        Return FilterDesign_c.MyRMC.LoadRMCparametersFromFile(FileName)
 
     End Function
 
@@ -1011,7 +1012,7 @@ Public Class DSPSIM
     ''' Level 0.9 and 250 are passed to the tone generator.
     ''' </summary>
     Public Sub CreateTestTone()
-        FilterDesign_c.Wav.GenerateToneWave(0.9, "TEST_TONE.wav", 250UI)
+        FilterDesign_c.Wav.GenerateToneWave(0.9, FilterDesign_c.Wav.ToneWaveFileName, 250UI)
     End Sub
 
     Public Function Get_Calibration_Level() As Double
@@ -1077,7 +1078,7 @@ Public Class DSPSIM
 
     Public Function GetSoundLevel() As Double
 
-        FilterDesign_c.Wav.GetBalanceLevel()
+        Return FilterDesign_c.Wav.GetBalanceLevel()
     End Function
 
     Public Sub GetBalanceGains(ByVal LeftLevel As Double, ByVal RightLevel As Double, ByVal SubLevel As Double)
@@ -1134,6 +1135,8 @@ Public Class DSPSIM
         Dim XDATA As New SignalArray_t(16384, "WAVE")
 
         XDATA.Type = 1
+        FilterDesign_c.Wav.LoadWaveFile(XDATA, Fname)
+        DSPform.PlotSignalArray(XDATA, 0, "Wave Samples=" & XDATA.Samples)
     End Sub
 
 
@@ -1142,6 +1145,7 @@ Public Class DSPSIM
         'but does not play it back to speaker 
         Dim I As Integer, XDATA As New SignalArray_t(16384, "FFT")
 
+        I = FilterDesign_c.Wav.LoadWaveFile(XDATA, Fname)
         If (I > 0) Then
             FilterDesign_c.Wav.TakeFFT(XDATA, True, False)
         End If

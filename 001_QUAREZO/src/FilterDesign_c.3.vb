@@ -282,6 +282,7 @@ Partial Friend Class FilterDesign_c
             Case 22 ' LOAD pathname or/and filename
                 i = InStr(UserCommand, " TARRAY ")
                 If i > 0 Then
+                    If Wav.LoadArrayFromText(Wav.Tarray, Mid(UserCommand, i + 8), True) > 0 Then Return CommandMessage("Tarray loaded", Sender)
                     Exit Function
                 ElseIf i = 0 Then
                     i = InStr(UserCommand, " FARRAY ")
@@ -699,8 +700,8 @@ Partial Friend Class FilterDesign_c
     End Function
     Private Function CommandPolarity(ByVal Command As String, ByVal Sender As Integer) As Boolean
 
-        D_S_P.Volumes(0) = SetPolarity(D_S_P.Volumes(0), Command, "VR")
-        D_S_P.Volumes(1) = SetPolarity(D_S_P.Volumes(1), Command, "VL")
+        D_S_P.Volumes(0) = SetPolarity(D_S_P.Volumes(0), Command, "VL")
+        D_S_P.Volumes(1) = SetPolarity(D_S_P.Volumes(1), Command, "VR")
         D_S_P.Volumes(2) = SetPolarity(D_S_P.Volumes(2), Command, "VS")
 
         D_S_P.Various(13) = SetPolarity(D_S_P.Various(13), Command, "LinS")

@@ -835,8 +835,9 @@ Partial Friend Class FilterDesign_c
     End Function
     ''' <summary>
     ''' FilterNumber 0 plots the filter being edited; 1 to 22 plot bank filters. With FDPflags
-    ''' bit 256 set and a valid axis, the new response is multiplied onto the one already in
-    ''' FrqResult. The previous response is copied before it is overwritten.
+    ''' bit 256 set and a valid axis, the new response is multiplied onto the combined response
+    ''' P_array, or without one onto the response already in FrqResult, copied before it is
+    ''' overwritten.
     ''' </summary>
     Friend Function FreqResponseOfFilter(ByVal FilterNumber As Integer, ByVal FrqResult As Double(,)) As Integer
         Dim AB(4) As Double
@@ -849,7 +850,7 @@ Partial Friend Class FilterDesign_c
             Array.Clear(FrqResult, 0, FrqResult.Length)
         ElseIf (FDPflags And 256UI) <> 0 Then
             ReDim SigArrayTmp(2, FrqResult.GetLength(1) - 1)
-            SIG.CopyArray(FrqResult, SigArrayTmp)
+            SIG.CopyArray(If(P_array, FrqResult), SigArrayTmp)
         End If
 
         If FilterNumber = 0 Then 'Overall

@@ -620,6 +620,7 @@ Partial Friend Class FilterDesign_c
 
 #Region "Listen room"
     Friend Function ListenRoom(ByVal PlotIt As Boolean) As MinMax_t
+        ListenRoom = Wav.ListenTheRoom(Wav.CaptureWave(0, 250), Wav.Tarray, 0, True, RMCparameters.AmbientNoise - 3)
         If PlotIt Then
             MyRMC.Tarray_Plot()
         End If

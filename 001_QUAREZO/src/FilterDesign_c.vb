@@ -178,7 +178,8 @@ Partial Friend Class FilterDesign_c
     Private Sub Store_Filter()
 
         ' Stores under the current slot number before any increment moves it.
-        TransferFromBlockToBank(SelectedFilterNumber)
+        Dim StoredFilter As Integer = SelectedFilterNumber
+        TransferFromBlockToBank(StoredFilter)
 
         ' Increment filter number
         If CBool(FDPflags And FilterDesignFlags.IncrementEnabled1) Then
@@ -194,7 +195,7 @@ Partial Friend Class FilterDesign_c
 
         ' Transfer calculated filter coefficients to DSP
         If CBool(FDPflags And FilterDesignFlags.AutoSend) Then
-            Send_Filter(SelectedFilterNumber)
+            Send_Filter(StoredFilter)
         End If
     End Sub
     Private Sub CalcButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CalcButton.Click

@@ -146,7 +146,7 @@ Public Class RMC_c
     ''' </summary>
     Friend Function LoadRMCparametersFromFile(ByVal FileName As String) As Boolean
         If Not System.IO.File.Exists(FileName) Then Return False
-        Dim Parameters As Object = DSPSIM.RMCparameters
+        Dim Parameters As ValueType = DSPSIM.RMCparameters
         For Each Line As String In System.IO.File.ReadAllLines(FileName)
             If Not LoadRMCparametersFromFile Then
                 LoadRMCparametersFromFile = InStr(Line, RMC_KEY, CompareMethod.Text) > 0

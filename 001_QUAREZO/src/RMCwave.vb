@@ -106,7 +106,6 @@ Public Class Wave_c
         Else
             RootDirectory = Root_Dir
         End If
-        RootDirectory = Root_Dir
         ' A trailing backslash lets file names be appended directly.
         If Not RootDirectory.EndsWith("\") Then RootDirectory &= "\"
         WorkDirectory = RootDirectory & ""
@@ -578,7 +577,6 @@ L0:     Return False
             Else
                 Angle += StartRate + DeltaRate * Angle_Index
             End If
-            Gen.Amplitude = SignalScale
         Next
         Return Gen.Samples
     End Function
@@ -692,6 +690,7 @@ L0:     Return False
             WaitForTimer(200)
             WavSaveAndClose()
             WaitForTimer(5)
+            LoadWaveFile(FilterDesign_c.Wav.Tarray, CapturedWave_FileName)
             ' The margin passed here is 5% of Tarray.Samples.
             VU_Level = SIG.AbsAverageInMargins(FilterDesign_c.Wav.Tarray, CInt(FilterDesign_c.Wav.Tarray.Samples * 0.05), _
                                         RMCparameters.AmbientNoise - 3, 4).Value
@@ -781,7 +780,29 @@ L2:     FilterDesign_c.Wav.StopPlayWave()
     End Function
 
     Private Function Get_Audio_Level() As Double
+        Return Return_Audio_Level(CaptureWave(0, 200))
+    End Function
 
+    ''' <summary>
+    ''' Records through the sound card while wave file WaveFile (SelectWaveFile's codes, 1 the RMC
+    ''' sweep) plays, or for Duration msec with 0; returns the capture's samples after its header.
+    ''' </summary>
+    Friend Function CaptureWave(ByVal WaveFile As Integer, ByVal Duration As Integer) As Byte()
+        Dim Samples() As Byte = New Byte() {}
+        Capture_Initialize()
+        WavRecord()
+        If WaveFile = 1 Then
+            PlayRMCSweep(0)
+        ElseIf WaveFile > 0 Then
+            PlayWave(SelectWaveFile(WaveFile), 0)
+        Else
+            WaitForTimer(Duration)
+        End If
+        WavSaveAndClose()
+        If System.IO.File.Exists(CapturedWave_FileName) Then
+            ReadBytesFromFile(CapturedWave_FileName, Samples, CInt(FileLen(CapturedWave_FileName)) - 44, 44)
+        End If
+        Return Samples
     End Function
 
     Friend Sub DisplaySoundLevel(ByVal SignalLevel As Double, ByVal Low As Double, ByVal High As Double, _
@@ -1456,12 +1477,13 @@ L0:     Return False
             ' The two 16-bit samples are added and divided by 65536, which keeps row 0 within ±1.
             ' Two full-scale samples give 65534/65536.
             Array1(0, I) = ((Array1(0, I) + Array1(1, I)) / 65536)
-            If Math.Abs(Array1(0, I)) > Max Then Max = Math.Abs(Array1(0, 1))
+            If Math.Abs(Array1(0, I)) > Max Then Max = Math.Abs(Array1(0, I))
         Next
         If Max < (0.707 * ((CDbl(Max0) + CDbl(Max1)) / 65536)) Then
             For I = 0 To Array1.GetLength(1) - 1
-                Array1(0, I) = ((Array1(0, I) - Array1(1, I)) / 65536)
-                If Math.Abs(Array1(0, I)) > Max Then Max = Math.Abs(Array1(0, 1))
+                ' Row 0 holds the sum by now, so the difference is the sum less twice row 1.
+                Array1(0, I) = Array1(0, I) - 2 * Array1(1, I) / 65536
+                If Math.Abs(Array1(0, I)) > Max Then Max = Math.Abs(Array1(0, I))
             Next
         End If
         ' Row 1 is cleared so that later stages see one channel only, in row 0.
@@ -1829,6 +1851,7 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
             SaveSweepHighHz = RMCparameters.HighSignalLevel
             RMCparameters.LowSignalLevel = RMCparameters.LoopBackLow
             RMCparameters.HighSignalLevel = RMCparameters.LoopBackHigh
+            Result = GetRoomFFT(CaptureWave(1, 0), "", False, False)
             RMCparameters.LowSignalLevel = SaveSweepLowHz
             RMCparameters.HighSignalLevel = SaveSweepHighHz
             If Result >= 0 Then
@@ -1896,6 +1919,7 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
         Dim ResultAtMin As New CM_SIGNAL_MATHS_1.Define.MinMax_t
         Dim ResultAtHalf As New CM_SIGNAL_MATHS_1.Define.MinMax_t
         Dim Volumes As Define.LeftRight_t = GetWaveOutVolumes()
+        ResultAtMin = ListenTheRoom(CaptureWave(0, 250), Tarray, 0, True, 0)
         If ResultAtMin.Min > RMCparameters.AmbientNoise Then
             Result.Count = -2
         Else
@@ -1905,14 +1929,17 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
                     Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
                     GoTo L0
                 End If
+                ResultAtMax = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 If Not GenerateToneWave(0.5, SelectWaveFile(5), 1000) Then
                     Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
                     GoTo L0
                 End If
+                ResultAtHalf = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 If Not GenerateToneWave(0.1, SelectWaveFile(5), 1000) Then
                     Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
                     GoTo L0
                 End If
+                ResultAtMin = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 Slope = (ResultAtMax.Min - ResultAtMin.Min) / 0.8
                 RMCparameters.MeasuredLinearity = Math.Abs(SIG.LinearToDB(ResultAtHalf.Min / (Slope * 0.5)))
                 If RMCparameters.MeasuredLinearity > Math.Abs(Linearity_in_DB) Then
@@ -1940,6 +1967,8 @@ L0:     SetWaveOutVolumes(Volumes)
             Level = SIG.DBToLinear(-96)
             While Level < 1
                 SetWaveOutVolume(Level)
+                CaptureWave(5, 0)
+                Result = GetWaveFileLevel(CapturedWave_FileName, 0)
                 If Result.Value >= AverageLevel Then
                     Result.Count = 0
                     Result.Index = 0
@@ -1974,7 +2003,9 @@ L0:     Return Result
     End Function
 
     Friend Function StartRMC(ByVal RMC_Method As Integer) As Integer
-        Dim Results As Integer = 0
+        Dim Capture() As Byte = New Byte() {}
+        If Get_RMC_Flag(RMCflags.Use_Capture) Then Capture = CaptureWave(1, 0)
+        Dim Results As Integer = StartRMC(Capture, Capture, Capture, RMC_Method)
         Return Results
     End Function
 
@@ -2289,12 +2320,18 @@ L1:     Return Result
         Select Case ErrorCode
             Case -6
                 If Not Get_RMC_Flag(RMCflags.Ignore_Noisy_Data) Then
+                Else
+                    Result = 0
                 End If
             Case MRS.No_Signal_Found
                 If Not Get_RMC_Flag(RMCflags.Ignore_No_Data) Then
+                Else
+                    Result = 0
                 End If
             Case MRS.CLIPPING_OF_DATA
                 If Not Get_RMC_Flag(RMCflags.Ignore_Overflow) Then
+                Else
+                    Result = 0
                 End If
             Case Else
         End Select
@@ -2456,7 +2493,13 @@ L1:     Return Result
     End Function
 
     Private Function GenerateNoiseSignal() As Boolean
-        Return True
+        ' Uniform white noise at the sweep's scale, as long as the sweep.
+        Dim Data(RMCparameters.Samples - 1) As Double
+        Dim Noise As New Random()
+        For I As Integer = 0 To Data.Length - 1
+            Data(I) = SignalScale * (2 * Noise.NextDouble() - 1)
+        Next
+        Return ExportWaveArray(Data, RMCparameters.Fs, NoiseSignal_FileName, RMCparameters.PolarityFlags)
     End Function
 
     Friend Function GenerateToneWave(ByVal Amplitude As Double, ByVal FileName As String,
@@ -2478,7 +2521,7 @@ L1:     Return Result
             GA.StartFreq = RMCparameters.ToneFrequency
             GA.EndFreq = RMCparameters.ToneFrequency
             GA.Fs = RMCparameters.Fs
-            GA.Amplitude = SignalScaleLoopBack
+            GA.Amplitude = Amplitude
 
             GenerateSignal(Data, GA)
             GenerateToneWave = ExportWaveArray(Data, GA.Fs, FileName, RMCparameters.PolarityFlags)
@@ -2504,7 +2547,7 @@ L1:     Return Result
             GA.StartFreq = frequency
             GA.EndFreq = frequency
             GA.Fs = RMCparameters.Fs
-            GA.Amplitude = SignalScaleLoopBack
+            GA.Amplitude = Amplitude
 
             GenerateSignal(Data, GA)
             GenerateToneWave = ExportWaveArray(Data, GA.Fs, FileName, RMCparameters.PolarityFlags)
@@ -2526,7 +2569,7 @@ L1:     Return Result
             GA.StartFreq = Frequency
             GA.EndFreq = Frequency
             GA.Fs = Fs
-            GA.Amplitude = 0.9
+            GA.Amplitude = Amplitude
             GenerateSignal(Data, GA)
             Return ExportWaveArray(Data, GA.Fs, FileName, RMCparameters.PolarityFlags)
         End If
@@ -2682,6 +2725,7 @@ L0:     Return A
             If (Original_FS <= 0) Or (Capture_FS <= 0) Or (Original_FS <> Capture_FS) Then
                 Return -1
             End If
+            Return LoadWaveFile(Array1, CapturedWave)
         End If
         WaveCaptureForRMC = 0
     End Function
@@ -3625,8 +3669,9 @@ L1:     SIG.ClearSignalArray(Array1)
         'No gains and no mute
         PlayWhiteNoise(PlaySoundFlags.SND_LOOP + PlaySoundFlags.SND_ASYNC)
         System.Threading.Thread.Sleep(10)
+        GetBalanceLevel = ListenTheRoom(CaptureWave(0, 200), Tarray, 0, True, 0).Min
         StopPlayWave()
-        Return 0
+        Return GetBalanceLevel
     End Function
 
     Private Sub SoundFromChannel(ByVal VolumeChannel As Integer)

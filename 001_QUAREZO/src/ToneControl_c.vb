@@ -19,8 +19,8 @@ Public Class ToneControl_c
         If TC.BassFreq <= 0 Then TC.BassFreq = 100
         If TC.TrebleFreq <= 0 Then TC.TrebleFreq = 10000
         Dim Bass, Treble As Filter_Spec
-        Bass.Type = Define.FilterType.ShelfLo : Bass.Fo = TC.BassFreq : Bass.Boost = TC.BassGain
-        Treble.Type = Define.FilterType.ShelfLo : Treble.Fo = TC.TrebleFreq
+        Bass.Type = Define.FilterType.ShelfLo : Bass.Fo = TC.BassFreq : Bass.Q = 0.707 : Bass.Boost = TC.BassGain
+        Treble.Type = Define.FilterType.ShelfLo : Treble.Fo = TC.TrebleFreq : Treble.Q = 0.707
         Treble.Boost = -TC.TrebleGain : Treble.Gain = TC.TrebleGain
         Return New Filter_Spec() {Bass, Treble}
     End Function
