@@ -524,10 +524,14 @@ L0:     Return False
         Return RetVal
     End Function
 
+    ''' <summary>
+    ''' PlaySoundA with a null name; Mono can't pass Nothing for a Declare's String.
+    ''' </summary>
+    Private Declare Function StopSound Lib "winmm.dll" Alias "PlaySoundA" (ByVal NullName As IntPtr, ByVal NullModuleHandle As IntPtr, ByVal uFlags As UInt32) As UInt32
+
     Friend Sub StopPlayWave()
-        Dim NullHandle As System.ModuleHandle
         ' Calling PlaySound with a null name stops any sound this process is playing.
-        PlaySound(Nothing, NullHandle, 0)
+        StopSound(IntPtr.Zero, IntPtr.Zero, 0)
     End Sub
 
     Friend Function FitSamplesToFs(ByVal Frequency As Double) As Double

@@ -40,6 +40,13 @@ static alias_t *find(const char *name)
     return NULL;
 }
 
+/* The program names files the Windows way; here the separators become slashes. */
+static void native_path(char *path)
+{
+    for (; *path; path++)
+        if (*path == '\\') *path = '/';
+}
+
 static void put32(unsigned char *p, unsigned int v) { p[0] = v; p[1] = v >> 8; p[2] = v >> 16; p[3] = v >> 24; }
 
 /* Writes the capture: the heard wave with its 16-bit samples scaled by the wave-out volume
@@ -125,6 +132,7 @@ int mciSendStringA(const char *command, char *reply, int replyLength, int callba
     }
     if (strcasecmp(verb, "save") == 0) {
         while (*rest == ' ') memmove(rest, rest + 1, strlen(rest));
+        native_path(rest);
         return rest[0] ? save(a, rest) : ERR_UNRECOGNIZED;
     }
     if (strcasecmp(verb, "close") == 0) {
@@ -149,16 +157,19 @@ int mciGetErrorStringA(unsigned int error, char *text, unsigned int length)
 unsigned int PlaySoundA(const char *name, void *module, unsigned int flags)
 {
     FILE *f;
+    char file[1024];
     (void)module;
     if (!name) {
         playing[0] = 0;
         return 1;
     }
-    if (!(f = fopen(name, "rb"))) return 0;
+    snprintf(file, sizeof file, "%s", name);
+    native_path(file);
+    if (!(f = fopen(file, "rb"))) return 0;
     fclose(f);
     for (int i = 0; i < ALIASES; i++)
-        if (aliases[i].used && aliases[i].recording) snprintf(aliases[i].heard, sizeof aliases[i].heard, "%s", name);
-    if (flags & SND_ASYNC) snprintf(playing, sizeof playing, "%s", name);
+        if (aliases[i].used && aliases[i].recording) snprintf(aliases[i].heard, sizeof aliases[i].heard, "%s", file);
+    if (flags & SND_ASYNC) snprintf(playing, sizeof playing, "%s", file);
     else playing[0] = 0;
     return 1;
 }
