@@ -237,6 +237,11 @@ Public Class DSPSIMTests
         Dim Batch As String = Folder & "batch.txt"
         IO.File.WriteAllLines(Batch, {"; test", "[BATCH]", "LOWPASS F=300 Q=0.7 G=0 FILTER=15", "GAINS LinS=-6 RinS=-6", "[END]"})
         Assert.True(DSP.Command("BATCH " & Batch))
+        Dim Samples As String = Folder & "tarray.txt"
+        IO.File.WriteAllLines(Samples, {"% Type=1", "% Fs=8000", "% Fbin=0", "% Flags=0", "% Scale=1", "% [DATA]", "0,0.5,0", "0.000125,-0.5,0"})
+        Assert.True(DSP.Command("LOAD TARRAY " & Samples))
+        Assert.Equal(2, FilterDesign_c.Wav.Tarray.Samples)
+        Assert.Equal(-0.5, FilterDesign_c.Wav.Tarray.Signal(0, 1))
         Assert.Equal(300.0, DSP.GetFilterSpec(15).Fo)
         Assert.Equal(10 ^ (-6 / 20), DSP.GetLeftInGain(), 6)
     End Sub
@@ -316,6 +321,29 @@ Public Class DSPSIMTests
         Assert.False(DSP.PlotFilter(23))
         DSP.GraphCompressorLUT()
         Assert.Equal(33, PlotPoints(FilterDesign_c.GraphLUT.AxiPlotX2, 0).Count)
+    End Sub
+
+    <Fact>
+    Public Sub MakesAndPlotsWaveFiles()
+        Dim DSP As DSPSIM = NewSim()
+        DSP.CreateTestTone()
+        Dim Header As New Define.WaveFileHeader_t
+        Assert.Equal(2000, DSP.GetWavInfo(Folder & "TEST_TONE.wav", Header))
+        DSP.PlotWaveFile(Folder & "TEST_TONE.wav")
+        Assert.Equal(2000, PlotPoints(DSPSIM.DSPform.MyPlot.GraphObject, 0).Count)
+        DSP.PlotWaveFileFFT(Folder & "TEST_TONE.wav")
+        Assert.Equal(1024, PlotPoints(DSPSIM.DSPform.MyPlot.GraphObject, 0).Count)
+        ' The default folder comes back for an empty name.
+        DSP.SetRootDirectory("")
+        Assert.EndsWith("DRADETIA Professional\MSC1\", DSP.GetRootDirectory())
+    End Sub
+
+    <Fact>
+    Public Sub ListensToTheRoom()
+        Dim DSP As DSPSIM = NewSim()
+        Dim Quiet As Define.MinMax_t = DSP.Listen(True)
+        Assert.InRange(Quiet.IndexMax, 1800, 4000)
+        Assert.Equal(-100.0, Quiet.Min)
     End Sub
 
     <Fact>

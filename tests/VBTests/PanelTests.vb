@@ -34,6 +34,24 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub FilterTypesEnableTheParametersTheirDesignReads()
+        Dim DSP As DSPSIM = NewSim()
+        DSP.DisplayFilterDesignPanel(True)
+        Dim Panel As FilterDesign_c = DSPSIM.DSPform
+        Try
+            ' Fo, Q, Boost and Gain boxes for Flat, Low Pass, High Pass, Peaking, Resonator, All pass,
+            ' Shelving and Coefficients.
+            Dim Expected() As String = {"0001", "1101", "1101", "1111", "1101", "1101", "1111", "0000"}
+            For Type As Integer = 0 To 7
+                Panel.Ftype.SelectedIndex = Type
+                Assert.Equal(Expected(Type), String.Concat({Panel.BoxFo, Panel.BoxQ, Panel.BoostBox, Panel.GainBox}.Select(Function(Box) If(Box.Enabled, "1", "0"))))
+            Next
+        Finally
+            DSP.DisplayFilterDesignPanel(False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RMCOptionsApplyTheirValuesAndFlags()
         Dim DSP As DSPSIM = NewSim()
         DSP.DisplayRMCparameters(True)
