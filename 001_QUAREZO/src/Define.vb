@@ -166,7 +166,8 @@ Public Delegate Function TemplateSoundOut(ByVal WaveFile As String, ByVal SoundM
 
 ''' <summary>
 ''' Bits of RMCparameters.OptionsFlags (Set_RMC_Flag, SetGetRMCFlags). The default &amp;H63FDD4
-''' sets Use_Capture, UseRemoveDC, CreateFiles, Use_Sweep_Calibration and Optimize_Filters.
+''' sets Use_Capture, UseRemoveDC, CreateFiles, Use_Sweep_Calibration, Plot_Filters and
+''' Optimize_Filters.
 ''' </summary>
 Public Enum RMCflags As UInt32
     Ignore_No_Data = &H1
@@ -180,7 +181,6 @@ Public Enum RMCflags As UInt32
     Use_PreCalibrate = &H200
     Plot_Filters = &H400
     Optimize_Filters = &H800
-    Calculate_Audio_Level = &H40000
     Use_Anther_Measured_Median = &H80000
     BetaFixVariable = &H100000
     DeBug = &H4000000

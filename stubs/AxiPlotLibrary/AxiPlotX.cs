@@ -57,6 +57,7 @@ namespace AxiPlotLibrary
 				Font, Brushes.Black, frame.Left, frame.Bottom + 4);
 			e.Graphics.DrawString((yAxis.Min + yAxis.Span).ToString("G4") + "\n" + yAxis.Title + "\n" + yAxis.Min.ToString("G4"),
 				Font, Brushes.Black, 2, frame.Top);
+			e.Graphics.SetClip(frame);
 			foreach (var channel in channels)
 			{
 				var line = new List<PointF>();
