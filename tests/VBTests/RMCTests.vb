@@ -158,4 +158,22 @@ Public Class RMCTests
         Assert.Equal(-5.0, DSP.Get_RMC_Parameters(Nothing).Balance_Right)
         Assert.Equal(0, DSP.Start_RMC(0))
     End Sub
+
+    <Fact>
+    Public Sub CalibratesAndRunsFromTheRMCPanel()
+        Dim DSP As DSPSIM = RMCSim()
+        DSP.DisplayRMCPanel()
+        Dim Panel As RMC_c = FilterDesign_c.MyRMC
+        Try
+            DSPSIM.RMCparameters.PIDloops = 3
+            Panel.AutoCalibrate.PerformClick()
+            Assert.StartsWith("Calibrated level = ", Panel.RMCmessages.Text)
+            Assert.InRange(DSP.Get_RMC_Parameters(Nothing).MeasuredAverage, -28, -16)
+            Assert.Equal(Panel.VolumeTrack.Value / 100, DSP.GetWaveOutVolume().Left, 1)
+            Panel.RunRMC.PerformClick()
+            Assert.EndsWith("RMC: OK", Panel.RMCmessages.Text)
+        Finally
+            Panel.Close()
+        End Try
+    End Sub
 End Class
