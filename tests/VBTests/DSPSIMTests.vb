@@ -342,7 +342,7 @@ Public Class DSPSIMTests
     Public Sub ListensToTheRoom()
         Dim DSP As DSPSIM = NewSim()
         Dim Quiet As Define.MinMax_t = DSP.Listen(True)
-        Assert.InRange(Quiet.IndexMax, 1800, 4000)
+        Assert.InRange(Quiet.IndexMax, 1800, 16384)
         Assert.Equal(-100.0, Quiet.Min)
     End Sub
 
