@@ -927,7 +927,7 @@ Public Class DSPSIM
     End Function
 
     Public Function GetWavInfo(ByVal FileName As String) As String
-        GetWavInfo = ""
+        GetWavInfo = FileName
         If FilterDesign_c.MyRMC.GetWaveHeader(GetWavInfo) = 0 Then GetWavInfo = "Error reading wave file"
     End Function
 

@@ -99,13 +99,15 @@ Public Class RMC_c
     End Function
 
     ''' <summary>
-    ''' The capture's header as text; returns its number of frames, 0 when it can't be read.
+    ''' The header of the wave file named in HeaderText, or of the capture when it is empty, as
+    ''' text; returns its number of frames, 0 when it can't be read.
     ''' </summary>
     Friend Function GetWaveHeader(ByRef HeaderText As String) As Integer
         Dim WH As New WaveFileHeader_t
-        GetWaveHeader = FilterDesign_c.Wav.ReadWaveHeaderFromFile(GetWaveFileName(), WH)
+        Dim FileName As String = If(HeaderText = "", GetWaveFileName(), HeaderText)
+        GetWaveHeader = FilterDesign_c.Wav.ReadWaveHeaderFromFile(FileName, WH)
         If GetWaveHeader > 0 Then
-            HeaderText = GetWaveFileName() & ": " & WH.SamplingFreq & "Hz, " & WH.NumberOfChannels & " channels, " &
+            HeaderText = FileName & ": " & WH.SamplingFreq & "Hz, " & WH.NumberOfChannels & " channels, " &
                 WH.BitsPerSample & " bits, " & GetWaveHeader & " samples"
         End If
     End Function

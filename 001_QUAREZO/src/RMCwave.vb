@@ -179,6 +179,7 @@ L0:     Return False
         RMCparameters.Fs = 8000
         RMCparameters.Samples = 16384
         RMCparameters.ToneFrequency = 500
+        RMCparameters.ToneAmplitude = 0.9
         RMCparameters.FlyTime = 0
         RMCparameters.MeasuredDelay = 0
         RMCparameters.MeasuredLinearity = 0
@@ -507,8 +508,8 @@ L0:     Return False
     End Function
 
     Friend Function PlayTestSweep(ByVal SoundMode As UInt32) As Boolean
-        If Not System.IO.File.Exists(SweepFileName) Then
-            If Not GenerateSweepWave(False) Then
+        If Not System.IO.File.Exists(CalibrateFileName) Then
+            If Not GenerateTestSweep() Then
                 PlaceMessage("Error creating Test Sweep wave file", False)
                 Return False
             End If
@@ -2019,6 +2020,7 @@ L0:     Return Result
         Dim FFT_RESULTS(2, 19) As Double
         Dim NumberOfFilters As Integer
         System.IO.File.Delete(RMC_Filters_FileName)
+        Result = CreateRMCFiles(False, False)
         If Result < 0 Then
             If Result = -25 Then
                 If FilterDesign_c.Get_RMC_Flag(RMCflags.Use_Sweep_Calibration) Then
@@ -2525,7 +2527,7 @@ L1:     Return Result
             GA.StartFreq = RMCparameters.ToneFrequency
             GA.EndFreq = RMCparameters.ToneFrequency
             GA.Fs = RMCparameters.Fs
-            GA.Amplitude = Amplitude
+            GA.Amplitude = Amplitude * SignalScaleLoopBack
 
             GenerateSignal(Data, GA)
             GenerateToneWave = ExportWaveArray(Data, GA.Fs, FileName, RMCparameters.PolarityFlags)
@@ -2551,7 +2553,7 @@ L1:     Return Result
             GA.StartFreq = frequency
             GA.EndFreq = frequency
             GA.Fs = RMCparameters.Fs
-            GA.Amplitude = Amplitude
+            GA.Amplitude = Amplitude * SignalScaleLoopBack
 
             GenerateSignal(Data, GA)
             GenerateToneWave = ExportWaveArray(Data, GA.Fs, FileName, RMCparameters.PolarityFlags)

@@ -1,10 +1,12 @@
 // Stand-in for the AxiPlotX ActiveX plot control (its .NET wrapper in AxiPlotLibrary), which can't
 // be had here. A plain Windows Forms control with the members QUAREZO calls: it keeps each
-// channel's points and draws them as lines against the axes' Min and Span.
+// channel's points and draws them as lines against the axes' Min and Span, or fits an axis the
+// code leaves unset to the points.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace AxiPlotLibrary
@@ -53,6 +55,8 @@ namespace AxiPlotLibrary
 			base.OnPaint(e);
 			var frame = new Rectangle(50, 10, Math.Max(1, Width - 60), Math.Max(1, Height - 40));
 			e.Graphics.DrawRectangle(Pens.Black, frame);
+			xAxis.Fit(channels.SelectMany(c => c.Points).Select(p => (double)p.X));
+			yAxis.Fit(channels.SelectMany(c => c.Points).Select(p => (double)p.Y));
 			e.Graphics.DrawString(xAxis.Min.ToString("G4") + "  " + xAxis.Title + "  " + (xAxis.Min + xAxis.Span).ToString("G4"),
 				Font, Brushes.Black, frame.Left, frame.Bottom + 4);
 			e.Graphics.DrawString((yAxis.Min + yAxis.Span).ToString("G4") + "\n" + yAxis.Title + "\n" + yAxis.Min.ToString("G4"),
@@ -105,12 +109,22 @@ namespace AxiPlotLibrary
 
 	public class PlotAxis
 	{
-		public double Min { get; set; }
-		public double Span { get; set; } = 1;
+		private double min, span = 1;
+		private bool set;
+		public double Min { get { return min; } set { min = value; this.set = true; } }
+		public double Span { get { return span; } set { span = value; this.set = true; } }
 		/// <summary>0 linear, 1 logarithmic.</summary>
 		public int ScaleType { get; set; }
 		public iPlotLibrary.TxiPlotAxisMode Mode { get; set; }
 		public string Title { get; set; } = "";
+
+		/// <summary>An axis whose Min and Span the code never set spans the values given.</summary>
+		internal void Fit(IEnumerable<double> values)
+		{
+			if (set || !values.Any()) return;
+			min = values.Min();
+			span = values.Max() > min ? values.Max() - min : 1;
+		}
 
 		/// <summary>Where v lies between Min and Min + Span, 0 to 1; NaN where it can't be drawn.</summary>
 		internal double Fraction(double v)

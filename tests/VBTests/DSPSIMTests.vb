@@ -271,6 +271,8 @@ Public Class DSPSIMTests
         Assert.Equal(80, DSP.GetWavInfo(File, Header))
         Assert.Equal(8000, Header.SamplingFreq)
         Assert.Equal(2US, Header.NumberOfChannels)
+        Assert.Matches("8000Hz.* 80 samples", DSP.GetWavInfo(File))
+        Assert.Equal("Error reading wave file", DSP.GetWavInfo(Folder & "missing.wav"))
         Dim Samples(2, 99) As Double
         Assert.Equal(80, DSP.ReadWavFile(Samples, File))
         Dim Peak As Double = 0
@@ -295,6 +297,10 @@ Public Class DSPSIMTests
         Dim Noise(2, 16383) As Double
         Assert.Equal(16384, DSP.ReadWavFile(Noise, Folder & "NOISE_SIGNAL.wav"))
         Assert.InRange(Noise(0, 100) ^ 2 + Noise(0, 200) ^ 2 + Noise(0, 300) ^ 2, 0.000001, 3)
+        ' The tone is at the default RMC amplitude, 0.9, of the loop-back level.
+        Dim Tone(2, 1999) As Double
+        Assert.Equal(2000, DSP.ReadWavFile(Tone, Folder & "TEST_TONE.wav"))
+        Assert.Equal(0.9 * 0.9, Enumerable.Range(0, 2000).Max(Function(I) Tone(0, I)), 2)
     End Sub
 
     <Fact>

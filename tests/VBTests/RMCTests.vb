@@ -87,7 +87,8 @@ Public Class RMCTests
         ' Ignoring overflow lets the clipped capture through.
         DSP.SetGetRMCFlags(RMCflags.Ignore_Overflow, True)
         Assert.True(DSP.Start_RMC(Clipped, Clipped, Clipped) >= 0)
-        IO.File.Delete(Folder & "SWEEP_FFT.txt")
+        ' A missing reference is made again, an unreadable one is reported.
+        IO.File.WriteAllText(Folder & "SWEEP_FFT.txt", "")
         Dim Heard As Byte() = Capture(Sweep(DSP))
         DSP.SetMessageString("")
         Assert.Equal(CInt(FilterDesign_c.MRS.FFT_File_Not_Found), DSP.Start_RMC(Heard, Heard, Heard))
@@ -150,12 +151,22 @@ Public Class RMCTests
         DSP.PlayTestSignal(False, True, True)
         Dim Level As Double = DSP.Calibrate(1)
         DSP.PlayTestSignal(False, True, False)
+        DSP.PlayTestSignal(True, True, True)
+        Assert.True(DSP.Calibrate(1) > 0)
+        DSP.PlayTestSignal(True, True, False)
         Dim Volume As Double = DSP.GetWaveOutVolume().Left
         Assert.Equal(0.5 * 0.5 * Volume, Level, 2)
         Assert.Equal(20 * Math.Log10(Level), DSP.GetSoundLevel(), 0)
         DSP.GetBalanceGains(-20, -18, -23)
         Assert.Equal(-3.0, DSP.Get_RMC_Parameters(Nothing).Balance_Left)
         Assert.Equal(-5.0, DSP.Get_RMC_Parameters(Nothing).Balance_Right)
+        Assert.Equal(0, DSP.Start_RMC(0))
+    End Sub
+
+    <Fact>
+    Public Sub RunsRMCOnAFreshStart()
+        Dim DSP As DSPSIM = NewSim()
+        DSP.setSignalScalingLevel(0.5, 0.5)
         Assert.Equal(0, DSP.Start_RMC(0))
     End Sub
 
@@ -170,6 +181,9 @@ Public Class RMCTests
             Assert.StartsWith("Calibrated level = ", Panel.RMCmessages.Text)
             Assert.InRange(DSP.Get_RMC_Parameters(Nothing).MeasuredAverage, -28, -16)
             Assert.Equal(Panel.VolumeTrack.Value / 100, DSP.GetWaveOutVolume().Left, 1)
+            Panel.PlaySweep.PerformClick()
+            Assert.True(DSP.Calibrate(1) > 0)
+            Panel.StopSound.PerformClick()
             Panel.RunRMC.PerformClick()
             Assert.EndsWith("RMC: OK", Panel.RMCmessages.Text)
         Finally
