@@ -783,7 +783,8 @@ Public Class DSPSIM
 
     Public Function GetToneControlResponse(ByRef TC As ToneControl_t, ByRef Array1(,) As Double, ByVal YaxisDB As Boolean) As Integer
 
-        Return FilterDesign_c.MyTC.Get_Tone_Control(TC, Array1)
+        GetToneControlResponse = FilterDesign_c.MyTC.Get_Tone_Control(TC, Array1)
+        If YaxisDB Then FilterDesign_c.SIG.CartesianToPolarArray(Array1, 64)
 
     End Function
 
@@ -903,11 +904,11 @@ Public Class DSPSIM
             If ReadWavFile > 0 Then
                 ReadWavFile = FilterDesign_c.Wav.ReadWaveFile(FileName, WH, Array1).Count
 
+                ' Row 0 is copied into row 1 across every column, so both rows carry the same samples.
+                For I = 0 To Array1.GetLength(1) - 1
+                    Array1(1, I) = Array1(0, I)
+                Next I
             End If
-            ' Row 0 is copied into row 1 across every column, so both rows carry the same samples.
-            For I = 0 To Array1.GetLength(1) - 1
-                Array1(1, I) = Array1(0, I)
-            Next I
 
         Else
 

@@ -385,6 +385,7 @@ Exit_Function_Get_N_Values:
         Try
             FileOpen(RewindFile, Fname, OpenMode.Input)
         Catch ErrText
+            RewindFile = 0
         End Try
 
     End Function

@@ -550,8 +550,8 @@ Partial Friend Class FilterDesign_c
                     Correlation.Flags = 0
                     Start = Wav.Fourier.CorrelateArrays(Wav.Tarray.Signal, Wav.Farray.Signal, Correlation.Signal, Correlation.Samples)
                     SIG.ShiftRightSignalArray(Correlation, 1)
-                    Start = InStr(UserCommand, " PLOT")
-                    If Start > 0 And Sender = 1 Then MyRMC.GraphSignalArray(Correlation, 0, "")
+                    i = InStr(UserCommand, " PLOT")
+                    If i > 0 And Sender = 1 Then MyRMC.GraphSignalArray(Correlation, 0, "")
                     Return CommandMessage("Correlation Peak at:" & Start * 1000 / Wav.Tarray.Fs & "msec", Sender)
                 Else
                     CommandMessage("Tarray or Farray is empty", Sender)
@@ -670,13 +670,13 @@ Partial Friend Class FilterDesign_c
     Private Function CommandVolumes(ByVal Command As String, ByVal Sender As Integer) As Boolean
         Dim temp As Double
         temp = Get_Value(Command, "L=")
-        D_S_P.Volumes(0) = CheckGainDB(temp * Sign(D_S_P.Volumes(0)))
+        D_S_P.Volumes(0) = CheckGainDB(temp) * If(D_S_P.Volumes(0) < 0, -1, 1)
 
         temp = Get_Value(Command, "R=")
-        D_S_P.Volumes(1) = CheckGainDB(temp * Sign(D_S_P.Volumes(1)))
+        D_S_P.Volumes(1) = CheckGainDB(temp) * If(D_S_P.Volumes(1) < 0, -1, 1)
 
         temp = Get_Value(Command, "S=")
-        D_S_P.Volumes(2) = CheckGainDB(temp * Sign(D_S_P.Volumes(2)))
+        D_S_P.Volumes(2) = CheckGainDB(temp) * If(D_S_P.Volumes(2) < 0, -1, 1)
 
         Return CommandMessage("", Sender)
     End Function
@@ -684,16 +684,16 @@ Partial Friend Class FilterDesign_c
         Dim temp As Double
 
         temp = Get_Value(Command, "LinS=")
-        D_S_P.Various(13) = CheckGainDB(temp * Sign(D_S_P.Various(13)))
+        D_S_P.Various(13) = CheckGainDB(temp) * If(D_S_P.Various(13) < 0, -1, 1)
 
         temp = Get_Value(Command, "RinS=")
-        D_S_P.Various(14) = CheckGainDB(temp * Sign(D_S_P.Various(14)))
+        D_S_P.Various(14) = CheckGainDB(temp) * If(D_S_P.Various(14) < 0, -1, 1)
 
         temp = Get_Value(Command, "SinL=")
-        D_S_P.Various(11) = CheckGainDB(temp * Sign(D_S_P.Various(11)))
+        D_S_P.Various(11) = CheckGainDB(temp) * If(D_S_P.Various(11) < 0, -1, 1)
 
         temp = Get_Value(Command, "SinR=")
-        D_S_P.Various(12) = CheckGainDB(temp * Sign(D_S_P.Various(12)))
+        D_S_P.Various(12) = CheckGainDB(temp) * If(D_S_P.Various(12) < 0, -1, 1)
 
         Return CommandMessage("", Sender)
 
@@ -734,13 +734,13 @@ Partial Friend Class FilterDesign_c
             MyRMC.ClearTextAndGraph()
             MyRMC.Tarray_Plot()
             MyRMC.DisplayArrayInfo(Wav.Tarray)
-            Exit Function
+            Return CommandMessage("", Sender)
         Else
             If InStr(Command, " FARRAY") > 0 Then
                 MyRMC.ClearTextAndGraph()
                 MyRMC.Farray_Plot()
                 MyRMC.DisplayArrayInfo(Wav.Farray)
-                Exit Function
+                Return CommandMessage("", Sender)
             Else
                 If InStr(Command, " LUT") > 0 Then
                     GraphCompressorLUT()

@@ -365,7 +365,7 @@ Partial Friend Class FilterDesign_c
 
         If Fspec.Type < 0 Or Fspec.Type >= 8 _
         Or Fspec.Fo < 0.0R Or Fspec.Fo > IIRfreq.GetSamplingFreq() / 2.1R _
-        Or Fspec.Q < 0.0R Or Fspec.Q > 80.0R Or Fspec.Boost > 24.0R Or Fspec.Gain > 24.0R Then
+        Or Fspec.Q < 0.0R Or Fspec.Q > 80.0R Or Abs(Fspec.Boost) > 24.0R Or Abs(Fspec.Gain) > 24.0R Then
             Return False
         End If
         Return True
@@ -438,10 +438,10 @@ Partial Friend Class FilterDesign_c
 
         If CheckFilterNumber(FilterNumber) Then
             FilterNumber = FilterNumber - 1
-            If Fbank.Coeff(FilterNumber, 0) > 1.999999R Or Fbank.Coeff(FilterNumber, 1) > 1.999999R Then Return -1
-            G = Fbank.Coeff(FilterNumber, 2)
-            If Fbank.Coeff(FilterNumber, 3) > G Then G = Fbank.Coeff(FilterNumber, 3)
-            If Fbank.Coeff(FilterNumber, 4) > G Then G = Fbank.Coeff(FilterNumber, 4)
+            If Abs(Fbank.Coeff(FilterNumber, 0)) > 1.999999R Or Abs(Fbank.Coeff(FilterNumber, 1)) > 1.999999R Then Return -1
+            G = Abs(Fbank.Coeff(FilterNumber, 2))
+            If Abs(Fbank.Coeff(FilterNumber, 3)) > G Then G = Abs(Fbank.Coeff(FilterNumber, 3))
+            If Abs(Fbank.Coeff(FilterNumber, 4)) > G Then G = Abs(Fbank.Coeff(FilterNumber, 4))
 
             If G > 1.999999R Then
                 G = 3.9999960000010004R / (2.0R * G)

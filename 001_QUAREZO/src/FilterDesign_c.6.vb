@@ -145,7 +145,7 @@ Partial Friend Class FilterDesign_c
         ' them.
         Coeff = New Double() {1.596889, -0.665473, 0.01575, 0.03707, 0.01575}
         Tarray = New Double(FrqResult.GetLength(0) - 1, FrqResult.GetLength(1) - 1) {}
-        SIG.CopyArrayRows(Tarray, FrqResult, 4)
+        SIG.CopyArrayRows(FrqResult, Tarray, 4)
         SubPathFreq(FilterCoeff, Scale, CascadeFilters, FrqResult)
         Result = IIRfreq.FreqResponse(Coeff, Tarray)
         SIG.MultArrays(FrqResult, Tarray)

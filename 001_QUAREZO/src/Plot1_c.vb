@@ -155,7 +155,7 @@ Public Class Plot1_c
         Plotlimits.Ystart = MinMax.Min : Plotlimits.Yspan = MinMax.Max - Plotlimits.Ystart
         Plotlimits.Ytype = 0      ' Linear
 
-        If PlotOptions.Swap = False And (Array1.Flags And 0) Then
+        If PlotOptions.Swap = False And (Array1.Flags And 32768) = 0 Then
             PlotOptions.SpanDB = Math.Abs(PlotOptions.SpanDB)
             If PlotOptions.YaxisDB = True And Plotlimits.Yspan > PlotOptions.SpanDB And PlotOptions.SpanDB > 0 Then
                 Plotlimits.Yspan = PlotOptions.SpanDB : Plotlimits.Ystart = MinMax.Max - Plotlimits.Yspan
@@ -180,7 +180,7 @@ Public Class Plot1_c
         ElseIf Trace = 2 Then
             GraphObject.Channel(Trace).Clear()
             For ndx = 0 To Ysamples - 1
-                GraphObject.Channel(Trace).AddXY(Array1.Signal(2, ndx), Y1Data(0, ndx))
+                GraphObject.Channel(Trace).AddXY(If(Array1.Type = 5 Or Array1.Type = 6, Array1.Fbin * ndx, Array1.Signal(2, ndx)), Y1Data(0, ndx))
             Next
         Else
             ' Add scale channel
@@ -318,7 +318,7 @@ Public Class Plot1_c
             Else
                 Dx = Math.Abs(MinMax.Max - MinMax.Min)
                 If Dx < 0.1 Then
-                    Min.Max = MinMax.Max * 1.1 : Min.Min = MinMax.Min * 0.9
+                    Min.Max = MinMax.Max + Math.Abs(MinMax.Max) * 0.1 : Min.Min = MinMax.Min - Math.Abs(MinMax.Min) * 0.1
                 Else
                     Min.Max = MinMax.Max : Min.Min = MinMax.Min
                 End If

@@ -72,14 +72,14 @@ Public Class Wave_c
 #Region "INITIALISATION"
     Public Sub New(ByVal RMC_SamplingFrequency As Double)
         SetUpFilingSystem(path & "")
-        RMCparameters.Fs = RMC_SamplingFrequency
         RMCparameters.Samples = 16384
-        ' A zero rate falls back to 8000 Hz.
-        If RMCparameters.Fs = 0 Then RMCparameters.Fs = 8000
         ' This reads FilterDesign_c.MyRMC's meter panel, so that object must exist before this
         ' class is created.
         LevelLineLength = FilterDesign_c.MyRMC.VuMeterPanel.Height + FilterDesign_c.MyRMC.VuMeterPanel.Location.Y
         DefaultRMC()
+        ' The given rate replaces DefaultRMC's; a zero rate falls back to 8000 Hz.
+        RMCparameters.Fs = RMC_SamplingFrequency
+        If RMCparameters.Fs = 0 Then RMCparameters.Fs = 8000
         ' ResetSignalArrays copies RMCparameters.Fs into the arrays, so it must run after
         ' DefaultRMC has set the parameters.
         ResetSignalArrays()
@@ -2362,7 +2362,7 @@ L1:     Return Result
         Destination.Type = Array1.Type
         Destination.Flags = Array1.Flags
         Destination.Scale = Array1.Scale
-        FileRoomFFT = ExportArray(Destination, FileName, False) <> 0
+        FileRoomFFT = ExportArray(Destination, FileName, False) > 0
     End Function
 
     Friend Function FileSingleArrayData(ByRef DataArray() As Double, ByVal Header As CM_SIGNAL_MATHS_1.Define.ArrayHeader_t, _
@@ -2380,7 +2380,7 @@ L1:     Return Result
         Destination.Type = Header.Type
         Destination.Flags = Header.Flags
         Destination.Scale = Header.Scale
-        FileSingleArrayData = ExportArray(Destination, FileName, False) <> 0
+        FileSingleArrayData = ExportArray(Destination, FileName, False) > 0
     End Function
 
     Friend Function SelectWaveFile(ByVal WaveFile As Integer) As String

@@ -317,10 +317,10 @@ Public Class Spectral_Windows
             sgn = System.Math.Sign(Log2n)
             Log2n = Math.Abs(Log2n)
             nbins = 1 << Log2n     '''' Shift 1 to left by Log2n
-            ' The transform is cut to the row length. The result is exact only when that length is
-            ' a power of two.
+            ' The transform is cut to the largest power of two in the row length, so it covers the
+            ' whole row only when that length is a power of two.
             If nbins > Farray.GetLength(1) Then
-                Log2n = Math.Log(Farray.GetLength(1)) / Math.Log(2)
+                Log2n = Int(Math.Log(Farray.GetLength(1)) / Math.Log(2))
                 nbins = 1 << Log2n
             End If
             ' Entries from nbins up to the end of the row are cleared, so caller data there is
@@ -444,9 +444,9 @@ Public Class Spectral_Windows
     Function ZeroComplexFFT(ByRef Array1(,) As Double, ByVal NumberOfBins As Integer, ByVal FFTlength As Integer)
         Dim i As Integer
         ZeroComplexFFT = 0
-        ' FFTlength is capped at half the row length.
-        If FFTlength > Array1.GetLength(1) / 2 Then
-            FFTlength = Array1.GetLength(1) / 2
+        ' FFTlength is capped at the row length.
+        If FFTlength > Array1.GetLength(1) Then
+            FFTlength = Array1.GetLength(1)
         End If
         ' Asking for more than FFTlength/2 - 1 bins clears every element of both rows.
         If NumberOfBins > (FFTlength / 2 - 1) Then
@@ -490,6 +490,8 @@ Public Class Spectral_Windows
         End If
         sign = Math.Sign(Points)
         Points = Shortest(Array1.GetLength(1), Array2.GetLength(1), Result.GetLength(1), Math.Abs(Points))
+        ' Both transforms take the largest power of two in Points, e.g. 100 gives 64.
+        Points = 1 << CInt(Int(Math.Log(Points) / Math.Log(2)))
 
         ReDim ArrayTemp(0 To 1, 0 To Points - 1)
 
@@ -499,8 +501,7 @@ Public Class Spectral_Windows
         CopyReal(Array1, Result, CInt(sign * Points))
         CopyReal(Array2, ArrayTemp, CInt(-sign * Points))
 
-        ' The transform length is 2^bins. This is exact only when Points is a power of two, e.g.
-        ' 64 gives 6.
+        ' The transform length is 2^bins, e.g. 64 gives 6.
         bins = CInt(Math.Log(Points) / Math.Log(2))
         Points = F_F_T(Result, bins)
         ' The return variable is reused as a holder for the second transform length before it gets

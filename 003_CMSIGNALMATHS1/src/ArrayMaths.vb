@@ -292,7 +292,7 @@ Public Class ArrayMaths
         Next
         ' Row 2 is written only when present, so two-row arrays are accepted.
         If Array1.GetLength(0) > 2 Then
-            For Ind_t = StartIndex + 1 To Array1.GetLength(1) - 1
+            For Ind_t = StartIndex To Array1.GetLength(1) - 1
                 Array1(2, Ind_t) = 0.0#
             Next
         End If
@@ -383,6 +383,8 @@ Public Class ArrayMaths
             ' becomes 0.
             NewSamples = Shortest(NewSamples, Array1.Signal.GetLength(1))
             If NewSamples > Array1.Samples Then
+                ' When growing, zeroing starts at the old count, so the samples held stay.
+                Start_t = Array1.Samples
                 Array1.Samples = NewSamples
             Else
                 ' When shrinking, zeroing starts at the new count. Row 2 is written, so the buffer
@@ -691,8 +693,8 @@ Public Class ArrayMaths
         Else
             D = 0.00001 * 0.00001
             For Ind_t = 0 To EndIndex
-                Result(0, Ind_t) /= D
-                Result(1, Ind_t) /= D
+                Result(0, Ind_t) = A(0, Ind_t) / D
+                Result(1, Ind_t) = A(1, Ind_t) / D
             Next
         End If
         DivArrays = EndIndex + 1
@@ -1810,7 +1812,7 @@ Public Class ArrayMaths
                 AbsAverageInMargins.Value = 0
                 For start_end = 0 To SumSamples - 1
                     AbsAverageInMargins.Value = AbsAverageInMargins.Value + Math.Abs(
-                        Array1.Signal(0, ind1 + SumSamples))
+                        Array1.Signal(0, ind1 + start_end))
                 Next
                 If AbsAverageInMargins.Value > Threshold Then
                     Exit For
@@ -1825,7 +1827,7 @@ Public Class ArrayMaths
                 AbsAverageInMargins.Value = 0
                 For start_end = 0 To SumSamples - 1
                     AbsAverageInMargins.Value = AbsAverageInMargins.Value + Math.Abs(
-                        Array1.Signal(0, ind1 - SumSamples))
+                        Array1.Signal(0, ind1 - start_end))
                 Next
                 If AbsAverageInMargins.Value > Threshold Then
                     Exit For

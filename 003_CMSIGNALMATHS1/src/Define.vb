@@ -130,8 +130,8 @@ Public Class Define
     MAG = 1
     IMAG = 2
     PHA = 2
-    FREQ = 3 + 1
-    TIME = 3 + 1
+    FREQ = 3
+    TIME = 3
   End Enum
 
 End Class

@@ -239,8 +239,8 @@ Public Class FreqResp
         ' X times the conjugate of Y, over |Y|^2.
         Dim Denominator As Double = (Y.real * Y.real + Y.imag * Y.imag)
         If Denominator = 0 Then
-            Z.real = Z.real * InfinityValue
-            Z.imag = Z.imag * InfinityValue
+            Z.real = X.real * InfinityValue
+            Z.imag = X.imag * InfinityValue
         Else
             Denominator = 1.0 / Denominator
             Z.real = (X.real * Y.real + X.imag * Y.imag) * Denominator
@@ -357,7 +357,7 @@ Public Class FreqResp
                 Max.IndexMax = K
 
             End If
-            If Arg2 < Max.Min Then
+            If Arg2 < Max.Min Or K = 0 Then
                 Max.Min = Arg2
                 Max.IndexMin = K
             End If
@@ -368,6 +368,7 @@ Public Class FreqResp
             For K = 0 To Farray.GetLength(1) - 1
                 Farray(0, K) *= Factor
             Next
+            Max.Max *= Factor : Max.Min *= Factor
         End If
         If (Mode And 2) <> 0 Then
             ' The floor is 1e-5 of the peak, 100 dB below it, which keeps Log10 off zero. A peak

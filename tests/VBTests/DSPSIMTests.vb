@@ -20,6 +20,8 @@ Public Class DSPSIMTests
         Assert.Equal(12.0, DSP.Get_RMC_Parameters(Nothing).MaxQ)
         Assert.Equal("DRADETIA DSP Simulator V1.0. Functionality is Enabled", DSP.GetStatus())
         Assert.False(DSP.LoadConfigurationFile(Folder & "missing.txt"))
+        ' The host's RMC sampling rate is kept.
+        Assert.Equal(16000.0, New DSPSIM(48000, 16000).Get_RMC_Parameters(Nothing).Fs)
     End Sub
 
     <Fact>
@@ -76,6 +78,11 @@ Public Class DSPSIMTests
         Assert.Equal(3.999996 / 6, C(3), 6)
         ' Nothing to scale, or A terms out of range: no scaling.
         Assert.False(DSP.ScaleFilter(1))
+        ' A large negative B is scaled by its size.
+        DSP.SetFilterCoefficients(4, {0.1, 0.2, -3.0, 1.0, 0.5})
+        Assert.True(DSP.ScaleFilter(4))
+        DSP.GetFilterCoefficients(4, C)
+        Assert.Equal(-1.999998, C(2), 6)
         DSP.SetFilterCoefficients(2, {2.5, 0, 1, 0, 0})
         Assert.False(DSP.ScaleFilter(2))
         Assert.False(DSP.ScaleAllFilters())
@@ -103,6 +110,12 @@ Public Class DSPSIMTests
         Farray = LogGrid(DSP, 400)
         Assert.Equal(10 ^ (12 / 20), DSP.GetPathResponse(1, Farray, False).Value, 2)
         Assert.False(DSP.GetPathResponse(9, Farray))
+        ' Path 8 with option bit 4 is the sub output: the sub path through its low-pass.
+        DSP.SetOptionFlag(4, True)
+        Farray = LogGrid(DSP, 400)
+        Assert.True(DSP.GetPathResponse(8, Farray))
+        Assert.Equal(20000.0, Farray(2, 399), 3)
+        Assert.True(DB(Farray, 399) < DB(Farray, 0) - 20)
     End Sub
 
     <Fact>
@@ -232,6 +245,11 @@ Public Class DSPSIMTests
         Assert.True(DSP.GetLeftVolume() < 0)
         Assert.True(DSP.GetRightVolume() > 0)
         Assert.True(DSP.GetSubVolume() < 0)
+        ' A new volume keeps the polarity; a muted channel takes the level given.
+        Assert.True(DSP.Command("VOLUME L=-6 R=-120 S=6"))
+        Assert.Equal(-10 ^ (-6 / 20), DSP.GetLeftVolume(), 6)
+        Assert.True(DSP.Command("VOLUME L=-6 R=-3 S=6"))
+        Assert.Equal(10 ^ (-3 / 20), DSP.GetRightVolume(), 6)
         Assert.False(DSP.Command("NONSENSE"))
         Assert.Equal("Invalid Command", DSP.GetFilterObject().Controls.Find("MessageBoard", True)(0).Text)
         Dim Batch As String = Folder & "batch.txt"
@@ -244,6 +262,9 @@ Public Class DSPSIMTests
         Assert.Equal(-0.5, FilterDesign_c.Wav.Tarray.Signal(0, 1))
         Assert.Equal(300.0, DSP.GetFilterSpec(15).Fo)
         Assert.Equal(10 ^ (-6 / 20), DSP.GetLeftInGain(), 6)
+        Assert.True(DSP.Command("POLARITY LinS-"))
+        Assert.True(DSP.Command("GAINS LinS=-12 RinS=-6"))
+        Assert.Equal(-10 ^ (-12 / 20), DSP.GetLeftInGain(), 6)
     End Sub
 
     <Fact>
@@ -282,6 +303,14 @@ Public Class DSPSIMTests
         Assert.Equal(0.5, Peak, 2)
         Assert.Equal(0.5 * Math.Sin(2 * Math.PI / 8), Samples(0, 1), 3)
         Assert.Equal(0, DSP.ReadWavFile(Samples, Folder & "missing.wav"))
+        ' A wave of no samples reads none, into an array not yet made.
+        Assert.True(DSP.MakeSineWave(1000, 8000, 0.5, 0, Folder & "empty.wav"))
+        Assert.Equal(0, DSP.ReadWavFile(Nothing, Folder & "empty.wav"))
+        ' Channels in opposite polarity are read as their difference.
+        DSPSIM.RMCparameters.PolarityFlags = RoomParameters.InvertPolarity Or RoomParameters.InvertMono Or RoomParameters.InvertSub Or RoomParameters.SwapSub
+        Assert.True(DSP.MakeSineWave(1000, 8000, 0.5, 10, File))
+        DSP.ReadWavFile(Samples, File)
+        Assert.Equal(0.5 * Math.Sin(2 * Math.PI / 8), Samples(0, 1), 3)
     End Sub
 
     <Fact>
@@ -323,10 +352,24 @@ Public Class DSPSIMTests
         DSP.SetPlotOptions(Options)
         Assert.True(DSP.PlotFilter(4))
         Assert.Equal(6.0, PlotPoints(Plot, 0).Max(Function(P) P.Y), 1)
+        ' A low-pass falls more than the 40 dB span, which the axis keeps.
+        DSP.CalculateAndStoreFilter(5, Spec(1, 1000, 0.7, 0, 0))
+        Assert.True(DSP.PlotFilter(5))
+        Assert.Equal(40.0, Plot.YAxis(0).Span, 6)
         Assert.True(DSP.PlotPath(1))
         Assert.False(DSP.PlotFilter(23))
         DSP.GraphCompressorLUT()
         Assert.Equal(33, PlotPoints(FilterDesign_c.GraphLUT.AxiPlotX2, 0).Count)
+        ' An FFT on trace 2 sits at its bins; a linear range of negative values keeps Min below Max.
+        Dim Spectrum As New CM_SIGNAL_MATHS_1.SignalArray_t(8, "FFT") With {.Type = 5, .Fs = 80, .Fbin = 10, .Samples = 8, .Flags = 8192, .Scale = 1}
+        Assert.True(DSPSIM.DSPform.PlotSignalArray(Spectrum, 2, ""))
+        Assert.Equal(30.0F, PlotPoints(Plot, 2)(3).X)
+        Dim Values As New CM_SIGNAL_MATHS_1.SignalArray_t(4, "Values") With {.Samples = 4}
+        For I As Integer = 0 To 3
+            Values.Signal(0, I) = -0.5 - I * 0.01
+        Next
+        Assert.True(DSPSIM.DSPform.PlotSignalArray(Values, 0, ""))
+        Assert.True(Plot.YAxis(0).Span > 0)
     End Sub
 
     <Fact>
@@ -361,6 +404,10 @@ Public Class DSPSIMTests
         Assert.Equal(6.0, DB(Farray, 0), 0)
         Assert.Equal(0.0, DB(Farray, Column(Farray, 1000)), 0)
         Assert.Equal(-6.0, DB(Farray, 299), 0)
+        ' In dB, row 0 holds the gains.
+        Farray = LogGrid(DSP, 300)
+        DSP.GetToneControlResponse(TC, Farray, True)
+        Assert.Equal({6.0, -6.0}, {Math.Round(Farray(0, 0)), Math.Round(Farray(0, 299))})
     End Sub
 
     <Fact>

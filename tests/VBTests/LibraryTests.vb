@@ -55,6 +55,14 @@ Public Class LibraryTests
         Assert.Equal(1.5, SIG.AbsAverageOfArray(A).real)
         Dim S As New SignalArray_t(8, "S")
         Assert.Equal(0.0, SIG.AverageOfSignalArray(S).real)
+        ' A burst at 40..59: the first 4-sample window from the front above 2 starts at 39, the
+        ' first from the back ends at 60.
+        Dim Burst As New SignalArray_t(100, "B") With {.Samples = 100}
+        For I As Integer = 40 To 59
+            Burst.Signal(0, I) = 1
+        Next
+        Dim Found As ValueIndex_t = SIG.AbsAverageInMargins(Burst, 10, 0.5, 4)
+        Assert.Equal({39, 60}, {Found.Index, Found.Count})
     End Sub
 
     <Fact>
@@ -134,6 +142,10 @@ Public Class LibraryTests
         Assert.Equal({2.0, 3.0, 4.0}, {A.Signal(0, 5), A.Signal(0, 6), A.Signal(0, 7)})
         ArrayMaths.AllocateArray(A, 0, 7, 0, -1, 8000, 8, "C", ManifestConstants.arf_Clear, 1, SamplesType_t.Tcomplex)
         Assert.Equal(0.0, A.Signal(0, 5))
+        ' Growing the sample count keeps the samples held.
+        A.Signal(0, 1) = 5 : A.Samples = 4
+        SIG.ResizeArraySamples(A, 6)
+        Assert.Equal({5.0, 6.0}, {A.Signal(0, 1), CDbl(A.Samples)})
     End Sub
 
     <Fact>
@@ -201,8 +213,13 @@ Public Class LibraryTests
         Assert.Equal(-1.0, Grid(0, 1), 9)
         Assert.Equal(1, Response.FreqToIndex(300, Grid))
         Dim P(,) As Double = {{0, 2}, {1, 0}, {1, 2}}
-        Dim M As MinMax_t = Response.CartesianToPolar(P, 1 Or 2 Or 4)
-        Assert.Equal(20 * Math.Log10(2), M.Max, 9)
+        Dim M As MinMax_t = Response.CartesianToPolar(P, 0)
+        Assert.Equal({2.0, 1.0}, {M.Max, M.Min})
+        ' Normalised, the peak and the least magnitude are those of the data given back.
+        P = New Double(,) {{0, 2}, {1, 0}, {1, 2}}
+        M = Response.CartesianToPolar(P, 1 Or 2 Or 4)
+        Assert.Equal(0.0, M.Max, 9)
+        Assert.Equal(20 * Math.Log10(0.5), M.Min, 9)
         Assert.Equal(90.0, P(1, 0), 9)
         Assert.Equal({20 * Math.Log10(0.5), 0.0}, {P(0, 0), P(0, 1)})
     End Sub
@@ -251,5 +268,19 @@ Public Class LibraryTests
         Assert.Equal(63, Windows.CorrelateArrays(A, A, R, 64))
         Assert.Equal(58, Windows.CorrelateArrays(A, B, R, 64))
         Assert.Equal(1.0, R(0, 58), 12)
+        ' Rows of 100 points: the FFT and the correlation take the first 64.
+        Dim A100(1, 99) As Double, R100(1, 99) As Double
+        For I As Integer = 0 To 99
+            A100(0, I) = Random.NextDouble() - 0.5
+        Next
+        Assert.Equal(63, Windows.CorrelateArrays(A100, A100, R100, 100))
+        Assert.Equal(64, Windows.FFT(A100, 7))
+        ' Three bins about the centre of a 16-point spectrum are bins 6 to 10.
+        Dim Z(1, 15) As Double
+        For I As Integer = 0 To 15
+            Z(0, I) = 1
+        Next
+        Windows.ZeroComplexFFT(Z, 3, 16)
+        Assert.Equal({1.0, 0.0, 0.0, 1.0}, {Z(0, 5), Z(0, 6), Z(0, 10), Z(0, 11)})
     End Sub
 End Class

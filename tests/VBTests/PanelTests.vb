@@ -34,6 +34,30 @@ Public Class PanelTests
     End Sub
 
     <Fact>
+    Public Sub CommandBoxReportsTheCorrelationPeak()
+        Dim DSP As DSPSIM = NewSim()
+        DSP.DisplayFilterDesignPanel(True)
+        Dim Panel As FilterDesign_c = DSPSIM.DSPform
+        Try
+            Dim Lines As New List(Of String) From {"% Type=1", "% Fs=8000", "% Fbin=0", "% Flags=0", "% Scale=1", "% [DATA]"}
+            Dim Random As New Random(5)
+            For I As Integer = 0 To 63
+                Lines.Add(I / 8000 & "," & (Random.NextDouble() - 0.5) & ",0")
+            Next
+            IO.File.WriteAllLines(Folder & "signal.txt", Lines)
+            Assert.True(DSP.Command("LOAD TARRAY " & Folder & "signal.txt"))
+            Assert.True(DSP.Command("LOAD FARRAY " & Folder & "signal.txt"))
+            DSP.SetMessageString("")
+            Panel.MessageBoard.Text = "CORRELATE"
+            Panel.CMD_OK.PerformClick()
+            ' A signal with itself peaks at zero lag, index 63: 7.875 msec at 8000 Hz.
+            Assert.Contains("Correlation Peak at:7.875msec", DSP.GetMessages())
+        Finally
+            DSP.DisplayFilterDesignPanel(False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FilterTypesEnableTheParametersTheirDesignReads()
         Dim DSP As DSPSIM = NewSim()
         DSP.DisplayFilterDesignPanel(True)

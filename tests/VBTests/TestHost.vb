@@ -7,7 +7,7 @@ Module TestHost
     Friend Folder As String
 
     Friend Function NewSim() As DSPSIM
-        Dim DSP As New DSPSIM(48000, 48000)
+        Dim DSP As New DSPSIM(48000, 8000)
         Folder = IO.Path.Combine(IO.Path.GetTempPath(), "quarezo-" & Guid.NewGuid().ToString("N")) & "/"
         DSP.SetRootDirectory(Folder)
         Return DSP
