@@ -161,6 +161,9 @@ Public Class RMCTests
         Assert.Equal(-3.0, DSP.Get_RMC_Parameters(Nothing).Balance_Left)
         Assert.Equal(-5.0, DSP.Get_RMC_Parameters(Nothing).Balance_Right)
         Assert.Equal(0, DSP.Start_RMC(0))
+        ' With capture off, the last capture is measured again.
+        DSP.SetGetRMCFlags(RMCflags.Use_Capture, False)
+        Assert.Equal(0, DSP.Start_RMC(0))
     End Sub
 
     <Fact>
