@@ -904,7 +904,8 @@ Public Class DSPSIM
             If ReadWavFile > 0 Then
                 ReadWavFile = FilterDesign_c.Wav.ReadWaveFile(FileName, WH, Array1).Count
 
-                ' Row 0 is copied into row 1 across every column, so both rows carry the same samples.
+                ' Row 0 is copied into row 1 across every column, so both rows carry the same
+                ' samples.
                 For I = 0 To Array1.GetLength(1) - 1
                     Array1(1, I) = Array1(0, I)
                 Next I

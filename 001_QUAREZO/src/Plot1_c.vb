@@ -296,7 +296,7 @@ Public Class Plot1_c
     ''' <summary>
     ''' This keeps the Y range from collapsing. Both zero gives ±1 dB or ±0.1 linear. A dB span
     ''' under 3 gets 1.5 added on each side, so -0.5..0.5 becomes -2..2. A linear span under 0.1 is
-    ''' widened by factors, so 0.5..0.55 becomes 0.45..0.605.
+    ''' widened by a tenth of each end's size, so 0.5..0.55 becomes 0.45..0.605.
     ''' </summary>
     Friend Function CheckMinMax(ByVal MinMax As Define.MinMax_t, ByVal IsDB As Boolean) As Define.MinMax_t
         Dim Dx As Double, Min As Define.MinMax_t
