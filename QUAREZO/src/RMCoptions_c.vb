@@ -1,175 +1,214 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class RMCoptions_c
-    Inherits System.Windows.Forms.Form
+    ''' <summary>
+    ''' Check boxes and the RMC option flag each one shows; boxes named Check... show the flag
+    ''' that ignores the fault, inverted.
+    ''' </summary>
+    Private FlagBoxes As Dictionary(Of CheckBox, RMCflags)
 
-    'Form overrides dispose to clean up the component list.
-    <System.Diagnostics.DebuggerNonUserCode()> _
-    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' components stays Nothing when the designer adds nothing that needs a container, so this
-        ' check avoids a null reference. On the finalizer path, where disposing is False, the
-        ' managed component list is left alone.
-        If disposing AndAlso components IsNot Nothing Then
-            components.Dispose()
-        End If
-        ' The base form's own disposal must run on both paths and after the component list, so
-        ' that its own resources are released whether or not disposing is True.
-        MyBase.Dispose(disposing)
+    Private Sub RMCoptions_c_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        OptionsInit()
+        EnableEvents = True
     End Sub
 
-    'Required by the Windows Form Designer
-    Private components As System.ComponentModel.IContainer
+    Private Function FilterBoxes() As CheckBox()
+        Return New CheckBox() {CheckLEQ1, CheckLEQ2, CheckLEQ3, CheckLEQ4, CheckLEQ5, Nothing, Nothing,
+            CheckREQ1, CheckREQ2, CheckREQ3, CheckREQ4, CheckREQ5}
+    End Function
 
     ''' <summary>
-    ''' WithEvents lets methods declared with a Handles clause on these fields attach to the
-    ''' controls automatically. Assigning a different control to one of these fields detaches the
-    ''' handlers from the old control and attaches them to the new one. Friend access lets any code
-    ''' in the same assembly read and replace these controls directly.
+    ''' True when filter n (bit n-1 of UseFilters) may be changed by the optimizer; n = 15 is the
+    ''' side it works on, True for the right EQ.
     ''' </summary>
-    Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents Label5 As System.Windows.Forms.Label
-    ''' <summary>
-    ''' A TextBox holds only a string. Any numeric setting taken from one of these boxes has to be
-    ''' parsed, and an empty or non-numeric entry will not convert on its own.
-    ''' </summary>
-    Friend WithEvents MedianEnd As System.Windows.Forms.TextBox
-    Friend WithEvents MedianStart As System.Windows.Forms.TextBox
-    Friend WithEvents MaxRMCfreq As System.Windows.Forms.TextBox
-    Friend WithEvents RMC_Sweep As System.Windows.Forms.CheckBox
-    Friend WithEvents MA_Bins As System.Windows.Forms.TextBox
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents RMC_Max_Q As System.Windows.Forms.TextBox
-    Friend WithEvents MaxFilters As System.Windows.Forms.TextBox
-    Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents QskewBox As System.Windows.Forms.TextBox
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
-    Friend WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents ThresholdBox As System.Windows.Forms.TextBox
-    Friend WithEvents Defaults As System.Windows.Forms.Button
-    Friend WithEvents PlotOnOff As System.Windows.Forms.CheckBox
-    Friend WithEvents MinRMCfreq As System.Windows.Forms.TextBox
-    Friend WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents IgnoreFreq As System.Windows.Forms.TextBox
-    Friend WithEvents IgnoreFreqH As System.Windows.Forms.TextBox
-    Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents StartSweep As System.Windows.Forms.TextBox
-    Friend WithEvents EndSWeep As System.Windows.Forms.TextBox
-    Friend WithEvents EnterValues As System.Windows.Forms.Button
-    Friend WithEvents PoorLevel As System.Windows.Forms.TextBox
-    Friend WithEvents Label13 As System.Windows.Forms.Label
-    Friend WithEvents Label14 As System.Windows.Forms.Label
-    Friend WithEvents GoodLevel As System.Windows.Forms.TextBox
-    Friend WithEvents Ambient As System.Windows.Forms.TextBox
-    Friend WithEvents Label15 As System.Windows.Forms.Label
-    Friend WithEvents DisplayFFT As System.Windows.Forms.CheckBox
-    Friend WithEvents Label17 As System.Windows.Forms.Label
-    Friend WithEvents ToneFreq As System.Windows.Forms.TextBox
-    Friend WithEvents CreateFiles As System.Windows.Forms.Button
-    Friend WithEvents FileRMCresults As System.Windows.Forms.CheckBox
-    Friend WithEvents Label16 As System.Windows.Forms.Label
-    Friend WithEvents NoiseFloor As System.Windows.Forms.TextBox
-    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
-    Friend WithEvents SweepSamples As System.Windows.Forms.TextBox
-    Friend WithEvents Label18 As System.Windows.Forms.Label
-    Friend WithEvents Label19 As System.Windows.Forms.Label
-    Friend WithEvents Label20 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
-    Friend WithEvents Label21 As System.Windows.Forms.Label
-    Friend WithEvents FlyDelay As System.Windows.Forms.TextBox
-    Friend WithEvents Label22 As System.Windows.Forms.Label
-    Friend WithEvents MaxFlyTime As System.Windows.Forms.TextBox
-    Friend WithEvents Label23 As System.Windows.Forms.Label
-    Friend WithEvents CorrQ As System.Windows.Forms.TextBox
-    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
-    Friend WithEvents Label24 As System.Windows.Forms.Label
-    Friend WithEvents CorrQValue As System.Windows.Forms.TextBox
-    Friend WithEvents Label25 As System.Windows.Forms.Label
-    Friend WithEvents MeanLevel As System.Windows.Forms.TextBox
-    Friend WithEvents Label26 As System.Windows.Forms.Label
-    Friend WithEvents PeakLevel As System.Windows.Forms.TextBox
-    Friend WithEvents ClearMdisplay As System.Windows.Forms.Button
-    Friend WithEvents UpdateMDisplay As System.Windows.Forms.Button
-    Friend WithEvents CheckSignal As System.Windows.Forms.CheckBox
-    Friend WithEvents AmbientCheck As System.Windows.Forms.CheckBox
-    Friend WithEvents DivRefFFT As System.Windows.Forms.CheckBox
-    Friend WithEvents MambientLabel As System.Windows.Forms.Label
-    Friend WithEvents Mambient As System.Windows.Forms.TextBox
-    Friend WithEvents ZeroDC As System.Windows.Forms.CheckBox
-    Friend WithEvents FFTdc As System.Windows.Forms.CheckBox
-    Friend WithEvents CalibHigh As System.Windows.Forms.TextBox
-    Friend WithEvents CalibLow As System.Windows.Forms.TextBox
-    Friend WithEvents Label27 As System.Windows.Forms.Label
-    Friend WithEvents Label28 As System.Windows.Forms.Label
-    Friend WithEvents Label29 As System.Windows.Forms.Label
-    Friend WithEvents SubFreq As System.Windows.Forms.TextBox
-    Friend WithEvents CheckSignalHigh As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckSignalLow As System.Windows.Forms.CheckBox
-    Friend WithEvents LevelLabel As System.Windows.Forms.Label
-    Friend WithEvents MedianLevel As System.Windows.Forms.TextBox
-    Friend WithEvents Label31 As System.Windows.Forms.Label
-    Friend WithEvents DeltaSlope As System.Windows.Forms.TextBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Diff_A1 As System.Windows.Forms.TextBox
-    Friend WithEvents DivLoopBackFFT As System.Windows.Forms.CheckBox
-    ''' <summary>
-    ''' A DomainUpDown's value is its Text or SelectedItem, drawn from its Items list. SelectedIndex
-    ''' is -1 while nothing is selected, so code reading it must handle that case.
-    ''' </summary>
-    Friend WithEvents RMCmethod As System.Windows.Forms.DomainUpDown
-    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
-    Friend WithEvents WinSizeLabel As System.Windows.Forms.Label
-    Friend WithEvents Label32 As System.Windows.Forms.Label
-    Friend WithEvents SysDelay As System.Windows.Forms.TextBox
-    Friend WithEvents Label34 As System.Windows.Forms.Label
-    Friend WithEvents MeasDelay As System.Windows.Forms.TextBox
-    Friend WithEvents TestSound As System.Windows.Forms.CheckBox
-    Friend WithEvents UseLastMedian As System.Windows.Forms.CheckBox
-    Friend WithEvents UseBalance As System.Windows.Forms.CheckBox
-    Friend WithEvents LoadDSP As System.Windows.Forms.CheckBox
-    Friend WithEvents Label30 As System.Windows.Forms.Label
-    Friend WithEvents FFTScale As System.Windows.Forms.TextBox
-    Friend WithEvents Label35 As System.Windows.Forms.Label
-    Friend WithEvents SetAudioLevel As System.Windows.Forms.TextBox
-    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
-    ''' <summary>
-    ''' With AutoCheck left at its default, radio buttons that share the same parent container
-    ''' uncheck each other. Moving either of these two to another container would let both be
-    ''' checked at once.
-    ''' </summary>
-    Friend WithEvents RightFilters As System.Windows.Forms.RadioButton
-    Friend WithEvents LeftFilters As System.Windows.Forms.RadioButton
-    Friend WithEvents CheckLEQ5 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckLEQ4 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckLEQ3 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckLEQ1 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckREQ5 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckREQ4 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckREQ3 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckREQ2 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckREQ1 As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckLEQ2 As System.Windows.Forms.CheckBox
-    Friend WithEvents FilterOptimizer As System.Windows.Forms.CheckBox
-    Friend WithEvents BetaLabel As System.Windows.Forms.Label
-    Friend WithEvents F1_F2 As System.Windows.Forms.TextBox
-    Friend WithEvents B1_B2 As System.Windows.Forms.TextBox
-    Friend WithEvents FixBeta As System.Windows.Forms.CheckBox
-    Friend WithEvents LoopHigh As System.Windows.Forms.TextBox
-    Friend WithEvents LoopLow As System.Windows.Forms.TextBox
-    Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents Label33 As System.Windows.Forms.Label
-    Friend WithEvents PID_Values As System.Windows.Forms.TextBox
-    Friend WithEvents PID_Label As System.Windows.Forms.Label
-    Friend WithEvents Label36 As System.Windows.Forms.Label
-    Friend WithEvents LinearityBox As System.Windows.Forms.TextBox
+    Friend Function GetCheckedFilter(ByVal FilterNumber As Integer) As Boolean
+        Return (RMCparameters.UseFilters And (1UI << (FilterNumber - 1))) <> 0
+    End Function
+
+    Friend Sub RefreshCheckBoxes()
+        Dim EnableSave As Boolean = EnableEvents
+        EnableEvents = False
+        If FlagBoxes Is Nothing Then
+            FlagBoxes = New Dictionary(Of CheckBox, RMCflags) From {{RMC_Sweep, RMCflags.Use_Capture},
+                {DivRefFFT, RMCflags.Use_Sweep_Calibration}, {DivLoopBackFFT, RMCflags.Use_PreCalibrate},
+                {FileRMCresults, RMCflags.CreateFiles}, {FFTdc, RMCflags.UseRemoveDC}, {AmbientCheck, RMCflags.Use_Paused},
+                {UseLastMedian, RMCflags.Use_Anther_Measured_Median}, {FixBeta, RMCflags.BetaFixVariable},
+                {FilterOptimizer, RMCflags.Optimize_Filters}, {PlotOnOff, RMCflags.Plot_Filters},
+                {CheckSignal, RMCflags.Ignore_Noisy_Data}, {CheckSignalHigh, RMCflags.Ignore_Overflow},
+                {CheckSignalLow, RMCflags.Ignore_No_Data}}
+        End If
+        For Each Box As KeyValuePair(Of CheckBox, RMCflags) In FlagBoxes
+            Box.Key.Checked = Get_RMC_Flag(Box.Value) Xor Box.Key.Name.StartsWith("Check")
+        Next
+        Dim Boxes() As CheckBox = FilterBoxes()
+        For N As Integer = 1 To Boxes.Length
+            If Boxes(N - 1) IsNot Nothing Then Boxes(N - 1).Checked = GetCheckedFilter(N)
+        Next
+        RightFilters.Checked = GetCheckedFilter(15)
+        LeftFilters.Checked = Not RightFilters.Checked
+        EnableEvents = EnableSave
+    End Sub
+
+    Private Sub FlagBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RMC_Sweep.CheckedChanged,
+            DivRefFFT.CheckedChanged, DivLoopBackFFT.CheckedChanged, FileRMCresults.CheckedChanged, FFTdc.CheckedChanged,
+            AmbientCheck.CheckedChanged, UseLastMedian.CheckedChanged, FixBeta.CheckedChanged, FilterOptimizer.CheckedChanged,
+            PlotOnOff.CheckedChanged, CheckSignal.CheckedChanged, CheckSignalHigh.CheckedChanged, CheckSignalLow.CheckedChanged
+        If Not EnableEvents Then Exit Sub
+        Dim Box As CheckBox = CType(sender, CheckBox)
+        Set_RMC_Flag(FlagBoxes(Box), Box.Checked Xor Box.Name.StartsWith("Check"))
+    End Sub
+
+    Private Sub FilterBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckLEQ1.CheckedChanged,
+            CheckLEQ2.CheckedChanged, CheckLEQ3.CheckedChanged, CheckLEQ4.CheckedChanged, CheckLEQ5.CheckedChanged,
+            CheckREQ1.CheckedChanged, CheckREQ2.CheckedChanged, CheckREQ3.CheckedChanged, CheckREQ4.CheckedChanged,
+            CheckREQ5.CheckedChanged, RightFilters.CheckedChanged
+        If Not EnableEvents Then Exit Sub
+        Dim Boxes As New List(Of CheckBox)(FilterBoxes())
+        Dim FilterNumber As Integer = If(sender Is RightFilters, 15, Boxes.IndexOf(CType(sender, CheckBox)) + 1)
+        SetGetFlag(RMCparameters.UseFilters, 1UI << (FilterNumber - 1), CType(sender, Object).Checked)
+    End Sub
 
     ''' <summary>
-    ''' Like every Boolean field, this starts as False and stays False until code in the class sets
-    ''' it.
+    ''' Fills every box from DSPSIM.RMCparameters.
     ''' </summary>
-    Private EnableEvents As Boolean
+    Friend Sub OptionsInit()
+        With RMCparameters
+            StartSweep.Text = CStr(.SweepLowHz)
+            EndSWeep.Text = CStr(.SweepHighHz)
+            SweepSamples.Text = CStr(.Samples)
+            MedianStart.Text = CStr(.MedianStartHz)
+            MedianEnd.Text = CStr(.MedianEndHz)
+            MinRMCfreq.Text = CStr(.RMClowHz)
+            MaxRMCfreq.Text = CStr(.RMChighHz)
+            IgnoreFreq.Text = CStr(.IgnoreFreqL)
+            IgnoreFreqH.Text = CStr(.IgnoreFreqH)
+            SubFreq.Text = CStr(.SubFrequency)
+            MaxFilters.Text = CStr(.MaxResonances)
+            RMC_Max_Q.Text = CStr(.MaxQ)
+            QskewBox.Text = CStr(.Qskew)
+            ThresholdBox.Text = CStr(.Threshold)
+            DeltaSlope.Text = CStr(.DeltaSlope)
+            Diff_A1.Text = CStr(.DiffAlpha)
+            Ambient.Text = CStr(.AmbientNoise)
+            NoiseFloor.Text = CStr(.NoiseData)
+            GoodLevel.Text = CStr(.HighSignalLevel)
+            PoorLevel.Text = CStr(.LowSignalLevel)
+            CalibHigh.Text = CStr(.CalibrationHigh)
+            CalibLow.Text = CStr(.CalibrationLow)
+            LoopHigh.Text = CStr(.LoopBackHigh)
+            LoopLow.Text = CStr(.LoopBackLow)
+            ToneFreq.Text = CStr(.ToneFrequency)
+            MaxFlyTime.Text = CStr(.MaxFlyTime)
+            CorrQ.Text = CStr(.CorrelationQuality)
+            MA_Bins.Text = CStr(.Window_Bins)
+            FFTScale.Text = CStr(.FFTscale)
+            SetAudioLevel.Text = CStr(.UsedRMCMedian)
+            SysDelay.Text = CStr(.SystemDelay)
+            F1_F2.Text = .Beta_F1 & "," & .Beta_F2
+            B1_B2.Text = .Beta_1 & "," & .Beta_2
+            PID_Values.Text = .PropGain & "," & .IntegralGain & "," & .DerivGain & "," & .PIDloops
+        End With
+        SetRMCchannels(FilterDesign_c.Wav.Selected_RMC_Mode)
+        RefreshCheckBoxes()
+        DisplayMeasurements(True)
+    End Sub
 
+    ''' <summary>
+    ''' Shows the last measurements, or clears them.
+    ''' </summary>
+    Friend Sub DisplayMeasurements(ByVal OnOff As Boolean)
+        Dim Boxes() As TextBox = {CorrQValue, MeanLevel, PeakLevel, Mambient, MedianLevel, MeasDelay, FlyDelay, LinearityBox}
+        Dim Values() As Double = {RMCparameters.MeasuredCorrelationQ, RMCparameters.MeasuredAverage, RMCparameters.MeasuredPeak,
+            RMCparameters.MeasuredAmbient, RMCparameters.MeasuredMedian, RMCparameters.MeasuredDelay, RMCparameters.FlyTime,
+            RMCparameters.MeasuredLinearity}
+        For I As Integer = 0 To Boxes.Length - 1
+            Boxes(I).Text = If(OnOff, FilterDesign_c.MyFormat(Values(I)), "")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the smoothing window usable: an odd number of bins from 3 up, a known window type
+    ''' and two distinct beta frequencies.
+    ''' </summary>
+    Friend Sub Check_Window()
+        If RMCparameters.Window_Bins < 3 Then RMCparameters.Window_Bins = 3
+        If RMCparameters.Window_Bins Mod 2 = 0 Then RMCparameters.Window_Bins += 1
+        If RMCparameters.WinType < 0 Or RMCparameters.WinType > 3 Then RMCparameters.WinType = 3
+        If RMCparameters.Beta_F2 = RMCparameters.Beta_F1 Then RMCparameters.Beta_F2 = RMCparameters.Beta_F1 + 1
+    End Sub
+
+    ''' <summary>
+    ''' Selects the RMC method (0 all channels .. 4 left and right) that StartRMC uses.
+    ''' </summary>
+    Friend Sub SetRMCchannels(ByVal RMC_Mode As Integer)
+        If RMC_Mode >= 0 And RMC_Mode < RMCmethod.Items.Count Then
+            RMCmethod.SelectedIndex = RMC_Mode
+            FilterDesign_c.Wav.Selected_RMC_Mode = RMC_Mode
+        End If
+    End Sub
+
+    Private Sub RMCmethod_SelectedItemChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RMCmethod.SelectedItemChanged
+        If EnableEvents Then SetRMCchannels(RMCmethod.SelectedIndex)
+    End Sub
+
+    Private Sub EnterValues_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnterValues.Click
+        Dim Beta(1), Frequencies(1), PID(3) As Double
+        GetValues(F1_F2.Text, Frequencies)
+        GetValues(B1_B2.Text, Beta)
+        GetValues(PID_Values.Text, PID)
+        With RMCparameters
+            .SweepLowHz = Val(StartSweep.Text)
+            .SweepHighHz = Val(EndSWeep.Text)
+            .Samples = CInt(Val(SweepSamples.Text))
+            .MedianStartHz = Val(MedianStart.Text)
+            .MedianEndHz = Val(MedianEnd.Text)
+            .RMClowHz = Val(MinRMCfreq.Text)
+            .RMChighHz = Val(MaxRMCfreq.Text)
+            .IgnoreFreqL = Val(IgnoreFreq.Text)
+            .IgnoreFreqH = Val(IgnoreFreqH.Text)
+            .SubFrequency = Val(SubFreq.Text)
+            .MaxQ = Val(RMC_Max_Q.Text)
+            .Qskew = Val(QskewBox.Text)
+            .Threshold = Val(ThresholdBox.Text)
+            .DeltaSlope = Val(DeltaSlope.Text)
+            .DiffAlpha = Val(Diff_A1.Text)
+            .AmbientNoise = Val(Ambient.Text)
+            .NoiseData = Val(NoiseFloor.Text)
+            .HighSignalLevel = Val(GoodLevel.Text)
+            .LowSignalLevel = Val(PoorLevel.Text)
+            .CalibrationHigh = Val(CalibHigh.Text)
+            .CalibrationLow = Val(CalibLow.Text)
+            .LoopBackHigh = Val(LoopHigh.Text)
+            .LoopBackLow = Val(LoopLow.Text)
+            .ToneFrequency = Val(ToneFreq.Text)
+            .MaxFlyTime = Val(MaxFlyTime.Text)
+            .CorrelationQuality = Val(CorrQ.Text)
+            .Window_Bins = CInt(Val(MA_Bins.Text))
+            .FFTscale = Val(FFTScale.Text)
+            .UsedRMCMedian = Val(SetAudioLevel.Text)
+            .SystemDelay = Val(SysDelay.Text)
+            .Beta_F1 = Frequencies(0) : .Beta_F2 = Frequencies(1)
+            .Beta_1 = Beta(0) : .Beta_2 = Beta(1)
+            .PropGain = PID(0) : .IntegralGain = PID(1) : .DerivGain = PID(2) : .PIDloops = PID(3)
+        End With
+        If Not FilterDesign_c.Wav.CheckRMCparameters() Then
+            FilterDesign_c.Wav.PlaceMessage("RMC values out of range were corrected")
+        End If
+        OptionsInit()
+    End Sub
+
+    Private Sub Defaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Defaults.Click
+        FilterDesign_c.Wav.DefaultRMC()
+        OptionsInit()
+    End Sub
+
+    Private Sub CreateFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreateFiles.Click
+        FilterDesign_c.Wav.CreateRMCFiles(True, True)
+    End Sub
+
+    Private Sub ClearMdisplay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearMdisplay.Click
+        DisplayMeasurements(False)
+    End Sub
+
+    Private Sub UpdateMDisplay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpdateMDisplay.Click
+        DisplayMeasurements(True)
+    End Sub
 End Class
