@@ -161,9 +161,6 @@ Public Enum AliasDirection_t As Integer
   MinusToPlus = 1
 End Enum
 
-Public Class ExtractArray_t
-End Class
-
 Public Module ArrayLimits
   ''' <summary>
   ''' Largest number of samples FFT_T transforms.

@@ -274,9 +274,9 @@ Public Class DSPSIM
 
     Public Sub SoundOutReference(ByVal RefToSoundOutFunction As TemplateSoundOut, ByVal OutFunctionSelect As Boolean)
         FilterDesign_c.Wav.SoundOut = RefToSoundOutFunction
-        ' Registers the delegate and also sets or clears RMC flag &H4000000 according to
-        ' OutFunctionSelect.
-        FilterDesign_c.Set_RMC_Flag(&H4000000UI, OutFunctionSelect)
+        ' Registers the delegate and also sets or clears the DeBug RMC flag, which sends the test
+        ' sounds to it, according to OutFunctionSelect.
+        FilterDesign_c.Set_RMC_Flag(RMCflags.DeBug, OutFunctionSelect)
     End Sub
 
     Public Function OutputSound(ByVal WaveFile As String, ByVal SoundMode As UInteger) As Boolean
@@ -1136,7 +1136,7 @@ Public Class DSPSIM
     Public Sub PlotWaveFile(ByVal Fname As String)
         Dim XDATA As New SignalArray_t(16384, "WAVE")
 
-        XDATA.Type = 1
+        XDATA.Type = ArrayType.TIME
         FilterDesign_c.Wav.LoadWaveFile(XDATA, Fname)
         DSPform.PlotSignalArray(XDATA, 0, "Wave Samples=" & XDATA.Samples)
     End Sub

@@ -382,10 +382,10 @@ Partial Friend Class FilterDesign_c
     End Function
     Private Function CheckCoeffs(ByVal Coeff As Double()) As Boolean
 
-        ' A1 and A2 are always checked. B0, B1 and B2 are checked only when FDPflags bit 16384
-        ' is set; otherwise large B values pass.
+        ' A1 and A2 are always checked. B0, B1 and B2 are checked only when FORMAT_Z_STUFF is
+        ' set; otherwise large B values pass.
         If Not CheckCoeff(Coeff(0)) Or Not CheckCoeff(Coeff(1)) Then Return False
-        If (FDPflags And 16384UI) > 0 Then
+        If (FDPflags And FilterDesignFlags.FORMAT_Z_STUFF) > 0 Then
             If Not CheckCoeff(Coeff(2)) Or Not CheckCoeff(Coeff(3)) Or Not CheckCoeff(Coeff(4)) Then Return False
         End If
         Return True

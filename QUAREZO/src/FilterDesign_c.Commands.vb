@@ -23,15 +23,15 @@ Partial Friend Class FilterDesign_c
         Dim SignaturePeak As Define.ValueIndex_t
         Dim Correlation As SignalArray_t
 
-        For i = 0 To 55
+        For i = 0 To Com.END_OF_COMMANDS - 1
             ' Option Compare Text makes InStr case-insensitive, and the first command string found
             ' anywhere in the line wins. A command string that also occurs inside a later one must
             ' therefore stay at the lower index, or the later command can never be reached.
             If InStr(UserCommand, CommandStrings(i)) > 0 Then Exit For
         Next
 
-        ' The loop leaves i at 56 only when no command string matched.
-        If i = 56 Then
+        ' The loop leaves i at END_OF_COMMANDS only when no command string matched.
+        If i = Com.END_OF_COMMANDS Then
             If Sender = 1 Then
                 DSPSIM.DSPform.MessagePanel.Text = "Press [Help On] to get help on Commands"
             End If
@@ -41,12 +41,12 @@ Partial Friend Class FilterDesign_c
         Select Case i
 
             ' The reply is sent before the form is hidden.
-            Case 33
+            Case Com.TERMINATE
                 ExecuteCommand = CommandMessage("", Sender)
                 Me.Visible = False
                 Exit Function
 
-            Case 0
+            Case Com.CLEAR
                 If InStr(UserCommand, " ARRAYS") > 0 Then
                     MyRMC.ClearAllArrays()
                     MyRMC.RMCmessages.Clear()
@@ -60,7 +60,7 @@ Partial Friend Class FilterDesign_c
 
                     Return CommandMessage("Array cleared", Sender)
                 End If
-            Case 1
+            Case Com.LPT_PORT
                 If InStr(UserCommand, " DEFAULT") > 0 Then
                     ' &H378 is the usual base address of the first parallel port.
                     PortAddress = &H378
@@ -73,20 +73,20 @@ Partial Friend Class FilterDesign_c
 
                 Return CommandMessage("LPT Port = " & Hex(PortAddress), Sender)
 
-            Case 2
-                Return Get_Yes_No(UserCommand, &H800UI, Sender)
-            Case 4
-                ExecuteCommand = Get_Yes_No(UserCommand, &H8000UI, Sender)
-                If (FDPflags And &H8000UI) Then
+            Case Com.CALC_AND_PLOT
+                Return Get_Yes_No(UserCommand, FilterDesignFlags.DisplayPlot, Sender)
+            Case Com.STORE_AND_SEND
+                ExecuteCommand = Get_Yes_No(UserCommand, FilterDesignFlags.AutoSend, Sender)
+                If (FDPflags And FilterDesignFlags.AutoSend) Then
                     Store.Text = "Store/DSP"
                 Else
                     Store.Text = "Store"
                 End If
 
-            Case 3
-                ExecuteCommand = Get_Yes_No(UserCommand, &H200UI, Sender)
+            Case Com.CALC_AND_STORE
+                ExecuteCommand = Get_Yes_No(UserCommand, FilterDesignFlags.AutoStore, Sender)
                 SetCalcAndStoreButton()
-            Case 9
+            Case Com.AUTOFILE
                 i = 1
                 IncrementFileName = CInt(Get_Value(UserCommand, "AUTOFILE"))
                 If IncrementFileName = 0 Then
@@ -94,7 +94,7 @@ Partial Friend Class FilterDesign_c
                 Else
                     Return CommandMessage("Auto save starts with file: FileName_" & IncrementFileName & ".wav", Sender)
                 End If
-            Case 5
+            Case Com.SCALE_AND_STORE
                 ExecuteCommand = Get_Yes_No(UserCommand, &H400UI, Sender)
                 If FDPflags And &H400UI Then
                     ScaleFilter.Text = "Scale && Store"
@@ -102,13 +102,13 @@ Partial Friend Class FilterDesign_c
                     ScaleFilter.Text = "Scale"
                 End If
 
-            Case 6
-                Return Get_Yes_No(UserCommand, &H1000UI, Sender)
+            Case Com.AUTO_INCREAMENT
+                Return Get_Yes_No(UserCommand, FilterDesignFlags.IncrementEnabled1, Sender)
 
-            Case 8
+            Case Com.FILE_TEXT
                 Return Get_Yes_No(UserCommand, &H1UI, Sender)
 
-            Case 7
+            Case Com.FILE_HEX
                 ExecuteCommand = Get_Yes_No(UserCommand, &H2UI, Sender)
                 If FDPflags And &H2UI Then
                     i = InStr(UserCommand, " DELIMITER=")
@@ -121,10 +121,10 @@ Partial Friend Class FilterDesign_c
                         Delimiter = ""
                     End If
                 End If
-            Case 23
+            Case Com.SAVE
 
                 If SaveCoefficients() Then Return CommandMessage("", Sender)
-            Case 24
+            Case Com.RMC
                 If InStr(UserCommand, " OPTIONS") > 0 Then
                     If InStr(UserCommand, " OFF") > 0 Then
                         HideRCMoptions()
@@ -147,7 +147,7 @@ Partial Friend Class FilterDesign_c
                     End If
                 End If
 
-            Case 25 'CALIBRATE
+            Case Com.CALIBRATE
                 ' The form is widened by the calibration group plus 2 pixels for the run. The
                 ' saved width is restored afterwards.
                 i = MyRMC.Width
@@ -162,7 +162,7 @@ Partial Friend Class FilterDesign_c
 
                 Return CommandMessage("", Sender)
 
-            Case 17
+            Case Com.RESET
                 ExecuteCommand = True
                 If InStr(UserCommand, " FILTERS") > 0 Then
                     FlatAllFilters(Fbank)
@@ -182,7 +182,7 @@ Partial Friend Class FilterDesign_c
                     End If
                 End If
 
-            Case 18 'Filing System
+            Case Com.SETTINGS 'Filing System
                 If InStr(UserCommand, " FLAGS=") > 0 Then
                     i = InStr(UserCommand, " FLAGS=")
                     ' " FLAGS=" is 7 characters long. The rest of the line is the hex value.
@@ -210,7 +210,7 @@ Partial Friend Class FilterDesign_c
                     Exit Function
                 End If
 
-            Case 19
+            Case Com.REFRESH
 
                 RefreshGUI()
                 If (Sender = 1) Then
@@ -219,9 +219,9 @@ Partial Friend Class FilterDesign_c
                 End If
                 Return CommandMessage("", Sender)
 
-            Case 10
+            Case Com.DAC
                 Return Get_Yes_No(UserCommand, &H4UI, Sender)
-            Case 12 'MAIN GAIN
+            Case Com.MAIN_COMP_GAIN 'MAIN GAIN
                 temp = Get_Value(UserCommand, "GAIN")
                 ' The stored gain is the clamped linear factor, but the text box shows the dB
                 ' value as entered. For example, GAIN=10 stores about 1.995 and displays 10.
@@ -229,22 +229,22 @@ Partial Friend Class FilterDesign_c
                 MainGain.Text = temp
                 Return CommandMessage("", Sender)
 
-            Case 13 'SUB GAIN
+            Case Com.SUB_COMP_GAIN 'SUB GAIN
                 temp = Get_Value(UserCommand, "GAIN")
                 LUTgain.SubLUT = CheckGainDB(temp)
                 SubGain.Text = temp
                 Return CommandMessage("", Sender)
 
-            Case 14 'DSP Volume (-120dB..+6dB)
+            Case Com.VOLUMES 'DSP Volume (-120dB..+6dB)
                 Return CommandVolumes(UserCommand, Sender)
 
-            Case 15 'DSP Internal Gains (-120dB..+6dB)
+            Case Com.PATH_GAINS 'DSP Internal Gains (-120dB..+6dB)
                 Return CommandPathGains(UserCommand, Sender)
 
-            Case 16
+            Case Com.POLARITY
                 Return CommandPolarity(UserCommand, Sender)
 
-            Case 20
+            Case Com.PLOT
                 If InStr(UserCommand, " OPTIONS") > 0 Then
                     If InStr(UserCommand, " OFF") > 0 Then
                         HidePlotOptionsPanel()
@@ -258,18 +258,18 @@ Partial Friend Class FilterDesign_c
                     Return CommandPlot(UserCommand, Sender)
                 End If
 
-            Case 11
+            Case Com.DISPLAY
                 If InStr(UserCommand, "HEX") > 0 Then
-                    FDPflags = FDPflags Or &H2000UI
+                    FDPflags = FDPflags Or FilterDesignFlags.FORMAT_F_Z
                     DisplayAllFilterCoefficients()
                     Return CommandMessage("", Sender)
                 ElseIf InStr(UserCommand, "DECIMAL") > 0 Then
-                    FDPflags = FDPflags And (Not &H2000UI)
+                    FDPflags = FDPflags And (Not FilterDesignFlags.FORMAT_F_Z)
                     DisplayAllFilterCoefficients()
                     Return CommandMessage("", Sender)
                 End If
 
-            Case 21 ' TONE
+            Case Com.TONE
 
                 If InStr(UserCommand, " OFF") > 0 Then
                     HideToneControl()
@@ -279,7 +279,7 @@ Partial Friend Class FilterDesign_c
                     Return CommandMessage("", Sender)
                 End If
 
-            Case 22 ' LOAD pathname or/and filename
+            Case Com.LOAD ' LOAD pathname or/and filename
                 i = InStr(UserCommand, " TARRAY ")
                 If i > 0 Then
                     If Wav.LoadArrayFromText(Wav.Tarray, Mid(UserCommand, i + 8), True) > 0 Then Return CommandMessage("Tarray loaded", Sender)
@@ -308,10 +308,10 @@ Partial Friend Class FilterDesign_c
                     CommandMessage("File not found", Sender)
                 End If
 
-            Case 26 To 32 'PIK DELAY LOWPASS HIGHPASS SCALE BESTAPPROX
-                ' Commands 26 to 32 map to filter kinds 0 to 6, in the order of their command
-                ' strings.
-                ExecuteCommand = GetFilterDataFromLine(UserCommand, i - 26, Sender)
+            Case Com.FLAT To Com.SHELVING
+                ' Commands FLAT to SHELVING map to filter kinds 0 to 6, in the order of their
+                ' command strings.
+                ExecuteCommand = GetFilterDataFromLine(UserCommand, i - Com.FLAT, Sender)
                 If ExecuteCommand Then
                     If InStr(UserCommand, "PLOT") > 0 Then
 
@@ -321,14 +321,14 @@ Partial Friend Class FilterDesign_c
                     Exit Function
                 End If
 
-            Case 34
+            Case Com.SHOW
 
                 ExecuteCommand = CommandMessage("", Sender)
                 If Me.Visible = False Then
                     Me.Visible = True
                 End If
 
-            Case 35
+            Case Com.FILTER
                 If InStr(UserCommand, " PANEL") > 0 Then
                     If InStr(UserCommand, " OFF") > 0 Then
                         ExecuteCommand = CommandMessage("", Sender)
@@ -342,12 +342,12 @@ Partial Friend Class FilterDesign_c
                     End If
                 End If
 
-            Case 36
+            Case Com.VERSION
                 ' Sender 1 is passed here instead of the caller's Sender.
                 Return CommandMessage("Rev 19A. June/29/2009", 1)
 
 
-            Case 37 ' GetBalance
+            Case Com.BALANCE ' GetBalance
                 Wav.PlaceMessage(". In progress ", True)
                 If InStr(UserCommand, " ALL") > 0 Then
                     Wav.GetBalance(True)
@@ -359,7 +359,7 @@ Partial Friend Class FilterDesign_c
 
 
                 Return CommandMessage("", Sender)
-            Case 38 'LINEARITY, defaults to 3 if not given
+            Case Com.LINEARITY 'LINEARITY, defaults to 3 if not given
                 temp = Get_Value(UserCommand, "LINEARITY")
                 ' A LINEARITY value of 0, or none given, means 3.
                 If temp = 0 Then temp = 3
@@ -372,29 +372,29 @@ Partial Friend Class FilterDesign_c
                 End If
                 Return CommandMessage("", Sender)
 
-            Case 39 'SHIFT
+            Case Com.SHIFT
                 ' SHIFT is converted to a whole number of samples by assignment to an Integer.
                 i = (Get_Value(UserCommand, "SHIFT"))
                 Wav.ShiftSignalArray(Wav.Tarray, i)
                 MyRMC.Tarray_Plot()
                 Return CommandMessage("", Sender)
 
-            Case 40 'INVERT
+            Case Com.FLIP
                 SIG.FlipSignal(Wav.Tarray)
                 MyRMC.Tarray_Plot()
                 Return CommandMessage("", Sender)
 
-            Case 41 'REVERSE
+            Case Com.SWAP_RI
                 SIG.SwapRealImagSignal(Wav.Tarray)
                 MyRMC.Tarray_Plot()
                 Return CommandMessage("", Sender)
 
-            Case 42 'SWAP
+            Case Com.EXCHANGE_TF
                 SIG.SwapSignalArrays(Wav.Tarray, Wav.Farray)
                 MyRMC.Tarray_Plot()
                 Return CommandMessage("", Sender)
 
-            Case 43 'MAXSIGNAL
+            Case Com.NORMALIZE
                 If Wav.Tarray.Samples > 0 Then
                     ' Tarray is scaled so its maximum becomes 0.9. For example, a maximum of 0.3
                     ' gives a factor of 3.
@@ -405,7 +405,7 @@ Partial Friend Class FilterDesign_c
                 End If
                 Return CommandMessage("", Sender)
 
-            Case 44  'F=T
+            Case Com.COPY_T_IN_F 'F=T
                 If Wav.Tarray.Samples > 0 Then
                     SIG.CopySignalArrayWithAttributes(Wav.Tarray, Wav.Farray)
                     If InStr(UserCommand, " PLOT") > 0 Then
@@ -418,7 +418,7 @@ Partial Friend Class FilterDesign_c
                     Return False
                 End If
 
-            Case 45 'T=F
+            Case Com.COPY_F_IN_T 'T=F
                 If Wav.Farray.Samples > 0 Then
                     SIG.CopySignalArrayWithAttributes(Wav.Farray, Wav.Tarray)
                     If InStr(UserCommand, " PLOT") > 0 Then
@@ -431,12 +431,12 @@ Partial Friend Class FilterDesign_c
                     Return False
                 End If
 
-            Case 46 'F=F*T
+            Case Com.MULT_FXT 'F=F*T
                 If Wav.Tarray.Samples > 0 And Wav.Farray.Samples > 0 Then
                     SIG.MultSignalArrays(Wav.Farray, Wav.Tarray)
-                    ' The product no longer carries the earlier array scale, so flag &H2000 is
+                    ' The product no longer carries the earlier array scale, so PLOT_SCALE is
                     ' cleared and Scale is set to 1.
-                    Set_Array_Flag(Wav.Farray, &H2000UI, False)
+                    Set_Array_Flag(Wav.Farray, ArrayFlags.PLOT_SCALE, False)
                     Wav.Farray.Scale = 1
                     If InStr(UserCommand, " PLOT") > 0 Then
                         MyRMC.Farray_Plot()
@@ -449,10 +449,10 @@ Partial Friend Class FilterDesign_c
                 End If
 
 
-            Case 47 'T=T*F
+            Case Com.MULT_TXF 'T=T*F
                 If Wav.Tarray.Samples > 0 And Wav.Farray.Samples > 0 Then
                     SIG.MultSignalArrays(Wav.Tarray, Wav.Farray)
-                    Set_Array_Flag(Wav.Tarray, &H2000UI, False)
+                    Set_Array_Flag(Wav.Tarray, ArrayFlags.PLOT_SCALE, False)
                     Wav.Tarray.Scale = 1
                     If InStr(UserCommand, " PLOT") > 0 Then
                         MyRMC.Tarray_Plot()
@@ -464,34 +464,34 @@ Partial Friend Class FilterDesign_c
                 End If
 
 
-            Case 48 'MULT Scalar on Tarray
+            Case Com.MULT_TXK 'MULT Scalar on Tarray
                 If Wav.Tarray.Samples > 0 Then
                     SIG.MultSignalArrayByK(Wav.Tarray, Get_Value(UserCommand, ""))
-                    Set_Array_Flag(Wav.Tarray, &H2000UI, False)
+                    Set_Array_Flag(Wav.Tarray, ArrayFlags.PLOT_SCALE, False)
                     MyRMC.Tarray_Plot()
                 Else
                     Wav.PlaceMessage("Array is empty")
                 End If
                 Return CommandMessage("", Sender)
 
-            Case 49 'MULT Scalar on Farray
+            Case Com.MULT_FXK 'MULT Scalar on Farray
                 If Wav.Farray.Samples > 0 Then
                     SIG.MultSignalArrayByK(Wav.Farray, Get_Value(UserCommand, ""))
-                    Set_Array_Flag(Wav.Farray, &H2000UI, False)
+                    Set_Array_Flag(Wav.Farray, ArrayFlags.PLOT_SCALE, False)
                     MyRMC.Farray_Plot()
                 Else
                     Wav.PlaceMessage("Array is empty")
                 End If
                 Return CommandMessage("", Sender)
 
-            Case 50 ' WAIT
+            Case Com.WAIT_MSEC
                 ' WAIT is given in milliseconds, because it becomes the timer interval. Zero or
                 ' negative values return without waiting.
                 i = CInt(Get_Value(UserCommand, "WAIT"))
                 If i > 0 Then WaitForTimer3(i)
                 Return CommandMessage("", Sender)
 
-            Case 51 ' FFT
+            Case Com.FFT
                 SampleNumber = CInt(Get_Value(UserCommand, "AVERAGES="))
                 If SampleNumber > 0 Then
                     ' Any positive AVERAGES= value only sets the average count, capped at 32, and
@@ -507,9 +507,9 @@ Partial Friend Class FilterDesign_c
                     SIG.CopySignalArray(Wav.Tarray, Wav.Farray)
                     Wav.TakeFFT(Wav.Farray, False, True)
 
-                    ' The flags are replaced outright with 1024, not OR-ed, so any earlier Farray
-                    ' flags are lost.
-                    Wav.Farray.Flags = 1024
+                    ' The flags are replaced outright with FULL_RANGE_FFT, not OR-ed, so any earlier
+                    ' Farray flags are lost.
+                    Wav.Farray.Flags = ArrayFlags.FULL_RANGE_FFT
                     Wav.Farray.Scale = 1
                     If Sender = 1 Then MyRMC.GraphSignalArray(Wav.Farray, 0, "")
                     Return CommandMessage("", Sender)
@@ -517,12 +517,12 @@ Partial Friend Class FilterDesign_c
                     Return CommandMessage("Tarray is empty", Sender)
                 End If
 
-            Case 52 ' Correlate
+            Case Com.CORRELATE
                 ' The correlation buffer holds 2^14 = 16384 samples.
                 Correlation = New SignalArray_t(2 ^ 14, "Corr")
 
                 If InStr(UserCommand, " REF") > 0 Then 'Take farray as reference signal
-                    Wav.TakeFFT(Wav.Tarray, Wav.Farray, Get_RMC_Flag(16UI), False)
+                    Wav.TakeFFT(Wav.Tarray, Wav.Farray, Get_RMC_Flag(RMCflags.UseRemoveDC), False)
                     SignaturePeak = Wav.Correlate(Wav.Farray, Correlation)
 
                     If SignaturePeak.Count > 0 Then
@@ -545,7 +545,7 @@ Partial Friend Class FilterDesign_c
                     ' The correlation length is that of the shorter array, so neither input is
                     ' read past its end.
                     Correlation.Samples = SIG.Shortest(Wav.Tarray.Samples, Wav.Farray.Samples)
-                    Correlation.Type = 1
+                    Correlation.Type = ArrayType.TIME
                     Correlation.Scale = 1
                     Correlation.Flags = 0
                     Start = Wav.Fourier.CorrelateArrays(Wav.Tarray.Signal, Wav.Farray.Signal, Correlation.Signal, Correlation.Samples)
@@ -559,7 +559,7 @@ Partial Friend Class FilterDesign_c
                 End If
 
 
-            Case 53 ' BATCH pathname or/and filename
+            Case Com.BATCH ' BATCH pathname or/and filename
                 i = InStr(UserCommand, "BATCH ")
                 If i > 0 Then
                     ' A negative result from ExecuteBatch falls through, and the function returns
@@ -567,14 +567,14 @@ Partial Friend Class FilterDesign_c
                     If ExecuteBatch(Mid(UserCommand, i + 6)) >= 0 Then Return CommandMessage("", Sender)
                 End If
 
-            Case 54 ' DEBUG
+            Case Com.DEBUG
                 If InStr(UserCommand, " ON") > 0 Then
                     Debug_Flag = True
                 ElseIf InStr(UserCommand, " OFF") > 0 Then
                     Debug_Flag = False
                 End If
                 Return CommandMessage("Debug mode is = " & Debug_Flag, Sender)
-            Case 55 ' ZEROPADD
+            Case Com.ZEROPAD
                 i = CInt(Get_Value(UserCommand, "ZEROPAD"))
                 ' ZEROPAD only lengthens Tarray. A value at or below the current sample count
                 ' leaves the length as it is.
@@ -651,7 +651,7 @@ Partial Friend Class FilterDesign_c
         '*******************************************************
         Dim CalcAndStore As Boolean
         ' Any nonzero result of the mask converts to True.
-        CalcAndStore = CBool(FDPflags And &H200UI)
+        CalcAndStore = CBool(FDPflags And FilterDesignFlags.AutoStore)
 
         If CalcAndStore Then
             ' The wider button fits the longer caption. Store is hidden because this button then

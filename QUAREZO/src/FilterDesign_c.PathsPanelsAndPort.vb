@@ -205,7 +205,7 @@ Partial Friend Class FilterDesign_c
         ' Row 2 holds the frequency of each point; the bin width is taken from the first two
         ' points.
         Tarray.Fbin = Tarray.Signal(2, 1) - Tarray.Signal(2, 0)
-        Tarray.Type = 2
+        Tarray.Type = ArrayType.FREQ
         Tarray.Samples = PlotPoints
         Tarray.Flags = 0
         Tarray.Scale = 1
@@ -233,13 +233,12 @@ Partial Friend Class FilterDesign_c
     End Function
 
     Friend Function PlotSignalArray(ByRef Sarray As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Trace As Integer, ByVal Legent As String) As Boolean
-        Dim Result As Boolean = PlotArray(Sarray, Trace, Legent)
-        Return Result
+        Return PlotArray(Sarray, Trace, Legent)
     End Function
 
     Friend Sub PlotFilterCombination(ByRef Filters() As Integer)
         Dim Tarray As New CM_SIGNAL_MATHS_1.SignalArray_t(PlotPoints, "Temp")
-        Tarray.Type = 2
+        Tarray.Type = ArrayType.FREQ
         Tarray.Flags = 0
         Tarray.Samples = DSPSIM.DSPform.FreqResponseOfFilters(Filters, Tarray.Signal)
         If Tarray.Samples > 0 Then

@@ -301,7 +301,6 @@ Partial Friend Class FilterDesign_c
         ' Rounded to a whole UInt32. For example, Fs 48000 and 1024 samples give 46.875 * 1000 =
         ' 46875.
         Dim NewFbin As UInt32 = (_ToFFT.Fs / _ToFFT.Samples) * 1000
-        Dim SI As CM_SIGNAL_MATHS_1.ExtractArray_t
         ' Fbin is msec aacuracy, so the FSdivNS has to be kHz accuracy round number, as much as possible. Same for Fs of course (in Hz).
         If _ToFFT.Fbin <> NewFbin Then
             ChangeOfName = True

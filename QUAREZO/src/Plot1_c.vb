@@ -32,26 +32,26 @@ Public Class Plot1_c
             Return 0
         End If
         Select Case Array1.Type
-            Case 2, 3, 5, 6, 8
+            Case ArrayType.FREQ, ArrayType.MAG, ArrayType.FFT, ArrayType.MAG_FFT, ArrayType.FREQ_DATA
                 Samples = PlotFrequencyArray(Array1, Trace)
                 If PlotOptions.Swap = False Then
                     ' Swap moves the second row into row 0, the row that is drawn, hence the phase
                     ' label.
-                    If PlotOptions.YaxisDB And (Array1.Flags And 32768) = 0 Then YLabel = "db" Else YLabel = "Linear"
+                    If PlotOptions.YaxisDB And (Array1.Flags And ArrayFlags.IGNORE_DB) = 0 Then YLabel = "db" Else YLabel = "Linear"
                 Else
                     YLabel = "Phase"
                 End If
                 XLabel = "Hz"
-            Case 1
+            Case ArrayType.TIME
                 Samples = PlotTimeArray(Array1, Trace)
                 XLabel = "msec"
                 YLabel = " % "
-            Case 0
+            Case ArrayType.ANY
                 Samples = PlotTimeArray(Array1, Trace)
                 XLabel = "Sample"
                 YLabel = "Linear"
-            Case 4, 7
-                ' Types 4, 7 and unknown types return 0 without touching the channels or the
+            Case ArrayType.POLAR, ArrayType.MAG_MAG
+                ' POLAR, MAG_MAG and unknown types return 0 without touching the channels or the
                 ' title.
                 Exit Function
             Case Else
@@ -71,13 +71,13 @@ Public Class Plot1_c
         Dim MinMax As Define.MinMax_t, Y1Data(,) As Double
         If Array1.Samples < 2 Then Return 0
         Dim YLevel As Double = Array1.Scale, Ysamples As Integer = Array1.Samples
-        ' Flag 32768 forces a linear axis even when dB is selected. The title label in
+        ' IGNORE_DB forces a linear axis even when dB is selected. The title label in
         ' PlotResponse uses the same test.
-        db = (PlotOptions.YaxisDB And 64) <> 0 And (Array1.Flags And 32768) = 0
-        Dim ScaleToPlot As Boolean = CBool(Array1.Flags And 8192)
+        db = (PlotOptions.YaxisDB And 64) <> 0 And (Array1.Flags And ArrayFlags.IGNORE_DB) = 0
+        Dim ScaleToPlot As Boolean = CBool(Array1.Flags And ArrayFlags.PLOT_SCALE)
         If YLevel = 0 Then YLevel = 1
-        If (Array1.Type = 5 Or Array1.Type = 6) And (Array1.Flags And 1024) Then
-            ' Flag 1024 on types 5 and 6 plots only the first half of Signal. The Double quotient
+        If (Array1.Type = ArrayType.FFT Or Array1.Type = ArrayType.MAG_FFT) And (Array1.Flags And ArrayFlags.FULL_RANGE_FFT) Then
+            ' FULL_RANGE_FFT on the FFT types plots only the first half of Signal. The Double quotient
             ' is rounded to even, so 1025 samples give 512.
             Ysamples = Ysamples / 2 : ReDim Y1Data(1, Ysamples - 1)
         Else
@@ -85,7 +85,7 @@ Public Class Plot1_c
         End If
         '------------------Copy amp array -------------------------------------------
         Dim Xdb As Double, ndx1 As Integer
-        If Array1.Type = 2 Or Array1.Type = 3 Then       ' RFR array
+        If Array1.Type = ArrayType.FREQ Or Array1.Type = ArrayType.MAG Then       ' RFR array
             For ndx = 0 To Ysamples - 1
                 Y1Data(0, ndx) = Array1.Signal(0, ndx)
                 Y1Data(1, ndx) = Array1.Signal(1, ndx)
@@ -112,7 +112,7 @@ Public Class Plot1_c
         End If
         ' Normalising before this step holds because scaling both rows by k scales the magnitude
         ' by k. The dB step below runs on the converted rows.
-        If Array1.Type = 2 Or Array1.Type = 5 Then FilterDesign_c.SIG.CartesianToPolarArray(Y1Data, 0)
+        If Array1.Type = ArrayType.FREQ Or Array1.Type = ArrayType.FFT Then FilterDesign_c.SIG.CartesianToPolarArray(Y1Data, 0)
         If db Then
             FilterDesign_c.SIG.ArrayLinearToDB(Y1Data, False)
             ' With no positive level the reference falls to -96 dB. After normalisation it sits at
@@ -127,8 +127,8 @@ Public Class Plot1_c
             PlotOptions.StartFreq = Xdb
         End If
         Xstop = PlotOptions.StopFreq : Xstart = PlotOptions.StartFreq
-        If (Array1.Type = 5 Or Array1.Type = 6) Then
-            ' Types 5 and 6 are placed at Fbin times the index, so their top is Fbin*Ysamples. The
+        If (Array1.Type = ArrayType.FFT Or Array1.Type = ArrayType.MAG_FFT) Then
+            ' FFT types are placed at Fbin times the index, so their top is Fbin*Ysamples. The
             ' other types take their frequencies from row 2.
             If Xstop > Array1.Fbin * Ysamples Then Xstop = Array1.Fbin * Ysamples
         Else
@@ -155,18 +155,18 @@ Public Class Plot1_c
         Plotlimits.Ystart = MinMax.Min : Plotlimits.Yspan = MinMax.Max - Plotlimits.Ystart
         Plotlimits.Ytype = 0      ' Linear
 
-        If PlotOptions.Swap = False And (Array1.Flags And 32768) = 0 Then
+        If PlotOptions.Swap = False And (Array1.Flags And ArrayFlags.IGNORE_DB) = 0 Then
             PlotOptions.SpanDB = Math.Abs(PlotOptions.SpanDB)
             If PlotOptions.YaxisDB = True And Plotlimits.Yspan > PlotOptions.SpanDB And PlotOptions.SpanDB > 0 Then
                 Plotlimits.Yspan = PlotOptions.SpanDB : Plotlimits.Ystart = MinMax.Max - Plotlimits.Yspan
             End If
         End If
         If PlotOptions.XaxisLog = True Then Plotlimits.Xtype = 1 Else Plotlimits.Xtype = 0      ' Log of normal x-axis
-        ' Without flag 8192 only the signal channel is redrawn. With it, trace 2 gets no
+        ' Without PLOT_SCALE only the signal channel is redrawn. With it, trace 2 gets no
         ' reference. Any other trace draws YLevel on channel 1 when Trace is 0, and on channel 0
         ' otherwise.
         If Not ScaleToPlot Then
-            If Array1.Type = 5 Or Array1.Type = 6 Then
+            If Array1.Type = ArrayType.FFT Or Array1.Type = ArrayType.MAG_FFT Then
                 GraphObject.Channel(Trace).Clear()
                 For ndx = 0 To Ysamples - 1
                     GraphObject.Channel(Trace).AddXY(Array1.Fbin * ndx, Y1Data(0, ndx))
@@ -180,7 +180,7 @@ Public Class Plot1_c
         ElseIf Trace = 2 Then
             GraphObject.Channel(Trace).Clear()
             For ndx = 0 To Ysamples - 1
-                GraphObject.Channel(Trace).AddXY(If(Array1.Type = 5 Or Array1.Type = 6, Array1.Fbin * ndx, Array1.Signal(2, ndx)), Y1Data(0, ndx))
+                GraphObject.Channel(Trace).AddXY(If(Array1.Type = ArrayType.FFT Or Array1.Type = ArrayType.MAG_FFT, Array1.Fbin * ndx, Array1.Signal(2, ndx)), Y1Data(0, ndx))
             Next
         Else
             ' Add scale channel
@@ -190,7 +190,7 @@ Public Class Plot1_c
                 Case Else
                     ndx1 = 0
             End Select
-            If Array1.Type = 5 Or Array1.Type = 6 Then
+            If Array1.Type = ArrayType.FFT Or Array1.Type = ArrayType.MAG_FFT Then
                 GraphObject.Channel(Trace).Clear()
                 GraphObject.Channel(ndx1).Clear()
                 For ndx = 0 To Ysamples - 1
@@ -211,15 +211,15 @@ Public Class Plot1_c
     End Function
     Friend Function PlotTimeArray(ByRef Array1 As SignalArray_t, ByVal Trace As Integer) As Integer
         Dim ndx As Integer, P1 As Integer, MinMax As Define.MinMax_t, Plotlimits As PlotAxes_t
-        ' Only types 0 and 1 get past this test. A type-1 array also needs at least two samples,
-        ' while type 0 is not checked here.
-        If (Array1.Samples < 2 Or Array1.Type <> 1) And Array1.Type <> 0 Then Return 0
+        ' Only types ANY and TIME get past this test. A TIME array also needs at least two
+        ' samples, while ANY is not checked here.
+        If (Array1.Samples < 2 Or Array1.Type <> ArrayType.TIME) And Array1.Type <> ArrayType.ANY Then Return 0
         Dim Dx As Double
         If Array1.Fs > 0 Then Dx = 1.0 / Array1.Fs Else Dx = 1.0
         If PlotOptions.Swap = True Then P1 = 1 Else P1 = 0  ' get correct signal to plot
         Dim Yresolution As Double, Ygain As Double
         ' Example: Fs=8000 with 801 samples spans 0 to 100 msec on x.
-        If Array1.Type = 1 Then
+        If Array1.Type = ArrayType.TIME Then
             ' Time arrays plot in percentage of full scake amplitude and msec
             Yresolution = 100.0 : Ygain = 1000.0
         Else
@@ -232,12 +232,12 @@ Public Class Plot1_c
         Plotlimits.Ystart = MinMax.Min : Plotlimits.Yspan = MinMax.Max - Plotlimits.Ystart
         Plotlimits.Ytype = 0      ' Linear
         Plotlimits.Xtype = 0 ' Log of normal x-axis
-        If Array1.Type = 1 Then
+        If Array1.Type = ArrayType.TIME Then
             MinMax.Min = 0.0
             MinMax.Max = Dx * (Array1.Samples - 1)
             Plotlimits.Xstart = MinMax.Min * Ygain
             Plotlimits.Xspan = (MinMax.Max * Ygain) - Plotlimits.Xstart
-            If Array1.Flags And 8192 Then
+            If Array1.Flags And ArrayFlags.PLOT_SCALE Then
                 ' The reference always goes to channel 1, so a signal requested on channel 1 moves
                 ' to channel 0.
                 Dim Trace1 As Integer = Trace, Trace2 As Integer = 1

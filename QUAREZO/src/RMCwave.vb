@@ -2705,7 +2705,7 @@ L1:     Return Result
                 End Select
             End If
         Next
-        If Get_RMC_Flag(1024) Then
+        If Get_RMC_Flag(RMCflags.Plot_Filters) Then
             DSPform.PlotFilterCombination(ResonanceFilters)
         End If
 ' Returns the number of filters stored, or minus the count reached at the first filter that fails.
