@@ -165,7 +165,7 @@ Public Class DSPSIM
                     If K > 0 Then s = Mid(s, 1, K - 1)
 
                     If Not CMD_Line Then
-                        K = InStr(1, s, DSPform.KeyStrings(24), vbTextCompare)
+                        K = InStr(1, s, DSPform.KeyStrings(KEY.ID_KEY_2), vbTextCompare)
                         If K > 0 Then CMD_Line = True
                     ElseIf Not Start_File Then
                         ' search for [CONFIGURATION] the start of the config label.
@@ -261,7 +261,7 @@ Public Class DSPSIM
                 ' caught here, so the function returns 0.
                 StringToHex = Convert.ToInt32(HexString, 16)
 
-            Catch abc As Exception
+            Catch ex As Exception
             End Try
 
         End If

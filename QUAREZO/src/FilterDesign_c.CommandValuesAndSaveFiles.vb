@@ -217,34 +217,34 @@ Partial Class FilterDesign_c
     Private Function Save_DSP_Parameters(ByVal FileNumber As Integer) As Boolean
         Dim Buf As String = ""
         Dim I As Integer
-        On Error GoTo wfperror
+        On Error GoTo WriteError
         If FileNumber = 0 Then Exit Function
         Call WriteData(FileNumber, " ")
         Call WriteData(FileNumber, "")
         Call WriteData(FileNumber, ";DSP Parameters")
         Call WriteData(FileNumber, "")
-        Call WriteData(FileNumber, KeyStrings(23))
+        Call WriteData(FileNumber, KeyStrings(KEY.ID_KEY))
         ' Blank-looking lines use " " and separators use "".
         Call WriteData(FileNumber, "[Mode_ZSERIES]")
         Call WriteData(FileNumber, "")
-        Call WriteData(FileNumber, KeyStrings(25))
+        Call WriteData(FileNumber, KeyStrings(KEY.MAIN_COMPRESSOR))
         ' Keys are numbered from 1, so table index 0 is written as LUT1 and index 32 as LUT33.
         For I = 0 To 32
             Call WriteData(FileNumber, "LUT" & CStr(I + 1) & "=" & CStr(D_S_P.MainLUT(I)))
         Next
         Call WriteData(FileNumber, "")
-        Call WriteData(FileNumber, KeyStrings(26))
+        Call WriteData(FileNumber, KeyStrings(KEY.SUB_COMPRESSOR))
         For I = 0 To 32
             Call WriteData(FileNumber, "LUT" & CStr(I + 1) & "=" & CStr(D_S_P.SubLUT(I)))
         Next
         Call WriteData(FileNumber, "")
-        Call WriteData(FileNumber, KeyStrings(27))
+        Call WriteData(FileNumber, KeyStrings(KEY.VARIOUS))
         ' VariousNames and D_S_P.Various must hold at least 19 entries.
         For I = 0 To 18
             Call WriteData(FileNumber, VariousNames(I) & "=" & CStr(D_S_P.Various(I)))
         Next
         Call WriteData(FileNumber, "")
-        Call WriteData(FileNumber, KeyStrings(28))
+        Call WriteData(FileNumber, KeyStrings(KEY.VOLUMES))
         Call WriteData(FileNumber, "Left=" & CStr(D_S_P.Volumes(0)))
         Call WriteData(FileNumber, "Right=" & CStr(D_S_P.Volumes(1)))
         Call WriteData(FileNumber, "Sub=" & CStr(D_S_P.Volumes(2)))
@@ -263,10 +263,10 @@ Partial Class FilterDesign_c
             Call WriteData(FileNumber, FilterSpecNames(4) & "=" & CStr(Fbank.Spec(I).Gain))
         Next
         Call WriteData(FileNumber, "")
-        Call WriteData(FileNumber, KeyStrings(29))
+        Call WriteData(FileNumber, KeyStrings(KEY.PARAM_END))
         Save_DSP_Parameters = True
         Exit Function
-wfperror:
+WriteError:
         FileClose(FileNumber)
         Save_DSP_Parameters = False
     End Function
@@ -287,25 +287,25 @@ wfperror:
             PrintLine(FileNumber, "DSP_Fs = " & CStr(Selected_Fs))
 
             PrintLine(FileNumber)
-            PrintLine(FileNumber, KeyStrings(24))
+            PrintLine(FileNumber, KeyStrings(KEY.ID_KEY_2))
             ' The sections are written in this order: RMC (flag 128), hex (flag 2), then plain
             ' parameters (flag 1).
             If (FDPflags And 128UI) Then
                 Success = MyRMC.WriteRMCParametersFile(FileNumber, False)
-                If Not Success Then GoTo wrpferro
+                If Not Success Then GoTo CloseFile
             End If
             If (FDPflags And 2UI) Then
                 Success = Make_HEX_Data(CStr(FileNumber))
-                If Not Success Then GoTo wrpferro
+                If Not Success Then GoTo CloseFile
             End If
             If (FDPflags And 1UI) Then
                 Success = Save_DSP_Parameters(FileNumber)
-                If Not Success Then GoTo wrpferro
+                If Not Success Then GoTo CloseFile
             End If
             WriteParametersFile = True
         Catch e As Exception
         End Try
-wrpferro:
+CloseFile:
         ' Reached on success, on failure and after an exception, so the file is always closed
         ' here.
         FileClose(FileNumber) 'chiude tutte le volte

@@ -31,7 +31,7 @@ Partial Class FilterDesign_c
     Friend WithEvents MenuSave1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuLoad As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MessageBoard As System.Windows.Forms.TextBox
-    Friend WithEvents MunuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FilterNameLabel As System.Windows.Forms.Label
     Friend WithEvents FilterName As System.Windows.Forms.TextBox
     Friend WithEvents CMD_OK As System.Windows.Forms.Button

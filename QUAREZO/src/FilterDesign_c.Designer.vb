@@ -47,7 +47,7 @@ Partial Class FilterDesign_c
         Me.MenuLoad = New System.Windows.Forms.ToolStripMenuItem
         Me.LoadConfigurationToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.EditParametersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.MunuHelp = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuHelp = New System.Windows.Forms.ToolStripMenuItem
         Me.OnToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.OffToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.OptionsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -516,7 +516,7 @@ Partial Class FilterDesign_c
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileToolStripMenuItem, Me.MunuHelp, Me.OptionsToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileToolStripMenuItem, Me.MenuHelp, Me.OptionsToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(290, 24)
@@ -554,13 +554,13 @@ Partial Class FilterDesign_c
         Me.EditParametersToolStripMenuItem.Size = New System.Drawing.Size(176, 22)
         Me.EditParametersToolStripMenuItem.Text = "Edit Parameters"
         '
-        'MunuHelp
+        'MenuHelp
         '
-        Me.MunuHelp.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
-        Me.MunuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OnToolStripMenuItem, Me.OffToolStripMenuItem})
-        Me.MunuHelp.Name = "MunuHelp"
-        Me.MunuHelp.Size = New System.Drawing.Size(54, 20)
-        Me.MunuHelp.Text = "[ Help ]"
+        Me.MenuHelp.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
+        Me.MenuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OnToolStripMenuItem, Me.OffToolStripMenuItem})
+        Me.MenuHelp.Name = "MenuHelp"
+        Me.MenuHelp.Size = New System.Drawing.Size(54, 20)
+        Me.MenuHelp.Text = "[ Help ]"
         '
         'OnToolStripMenuItem
         '

@@ -418,8 +418,8 @@ Exit_Function_Get_N_Values:
         End If
 
         'Read the FILTERS
-        If LocateField(FileNumber, KeyStrings(23)) = False Then
-            ret = 23
+        If LocateField(FileNumber, KeyStrings(KEY.ID_KEY)) = False Then
+            ret = KEY.ID_KEY
             GoTo CloseFile
         End If
 
@@ -430,34 +430,34 @@ Exit_Function_Get_N_Values:
             ' The section is initialised before the read and again after a failed read. A partial
             ' read therefore never leaves mixed data.
             InitLUT(D_S_P.MainLUT)
-            If ReadFileValues(FileName, FileNumber, 25, D_S_P.MainLUT) = False Then
+            If ReadFileValues(FileName, FileNumber, KEY.MAIN_COMPRESSOR, D_S_P.MainLUT) = False Then
                 InitLUT(D_S_P.MainLUT)
-                ret = 25    'LUT1 Read error
+                ret = KEY.MAIN_COMPRESSOR    'LUT1 Read error
                 GoTo CloseFile
             End If
 
             InitLUT(D_S_P.SubLUT)
-            If ReadFileValues(FileName, FileNumber, 26, D_S_P.SubLUT) = False Then
+            If ReadFileValues(FileName, FileNumber, KEY.SUB_COMPRESSOR, D_S_P.SubLUT) = False Then
                 InitLUT(D_S_P.SubLUT)
-                ret = 26             'LUT2 read error
+                ret = KEY.SUB_COMPRESSOR             'LUT2 read error
                 GoTo CloseFile
             End If
         End If
 
         If (FDPflags And 32UI) Then  'Read the VARIOUS
             InitVarious(D_S_P.Various)
-            If ReadFileValues(FileName, FileNumber, 27, D_S_P.Various) = False Then
+            If ReadFileValues(FileName, FileNumber, KEY.VARIOUS, D_S_P.Various) = False Then
                 InitVarious(D_S_P.Various)
-                ret = 27    'Various read error
+                ret = KEY.VARIOUS    'Various read error
                 GoTo CloseFile
             End If
         End If
 
         If (FDPflags And 16UI) Then  'Read the VOLUMES
             InitVolumes(D_S_P.Volumes)
-            If ReadFileValues(FileName, FileNumber, 28, D_S_P.Volumes) = False Then
+            If ReadFileValues(FileName, FileNumber, KEY.VOLUMES, D_S_P.Volumes) = False Then
                 InitVolumes(D_S_P.Volumes)
-                ret = 28    'Volumes read error
+                ret = KEY.VOLUMES    'Volumes read error
                 GoTo CloseFile
             End If
         End If

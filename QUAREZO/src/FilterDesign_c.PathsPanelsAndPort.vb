@@ -217,23 +217,23 @@ Partial Friend Class FilterDesign_c
         Return Result
     End Function
 
-    Friend Function PlotArray(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Trace As Integer, ByVal Legent As String) As Boolean
+    Friend Function PlotArray(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Trace As Integer, ByVal Legend As String) As Boolean
         Dim Result As Boolean = False
         If MyPlot.OpenRMCGraph Then
             If MyPlot Is Nothing Then MyPlot = New Plot1_c
             If Not MyPlot.Created Then MyPlot = New Plot1_c
-            If MyPlot.PlotResponse(Array1, Trace, Legent) > 0 Then
+            If MyPlot.PlotResponse(Array1, Trace, Legend) > 0 Then
                 MyPlot.Show()
                 Result = True
             End If
-        ElseIf MyPlot.PlotResponse(Array1, Trace, Legent) > 0 Then
+        ElseIf MyPlot.PlotResponse(Array1, Trace, Legend) > 0 Then
             Result = True
         End If
         Return Result
     End Function
 
-    Friend Function PlotSignalArray(ByRef Sarray As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Trace As Integer, ByVal Legent As String) As Boolean
-        Return PlotArray(Sarray, Trace, Legent)
+    Friend Function PlotSignalArray(ByRef Sarray As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Trace As Integer, ByVal Legend As String) As Boolean
+        Return PlotArray(Sarray, Trace, Legend)
     End Function
 
     Friend Sub PlotFilterCombination(ByRef Filters() As Integer)
@@ -587,14 +587,14 @@ Partial Friend Class FilterDesign_c
 
 
     Private Sub Optimize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Optimize.Click
-        Dim Legent As String = "Busy"
+        Dim Legend As String = "Busy"
         Dim Backcolor As Color = Color.LightGreen
         Dim Right_Left As Boolean
 
         If Not EnableEvents Then Exit Sub
         ' The first call shows "Busy". The call after OptimizeFilters uses the same variables to
         ' put back the original look.
-        DSPSIM.DSPform.WorkButton(sender, Backcolor, Legent)
+        DSPSIM.DSPform.WorkButton(sender, Backcolor, Legend)
         Wav.PlaceMessage("RMC filter set selected from [Plot Path]")
         '   Optimize now
         If Selected_Plot = 9 Then
@@ -611,7 +611,7 @@ Partial Friend Class FilterDesign_c
             Wav.PlaceMessage("=Right", True)
         End If
         MyRMC.OptimizeFilters(Right_Left)
-        DSPSIM.DSPform.WorkButton(sender, Backcolor, Legent)
+        DSPSIM.DSPform.WorkButton(sender, Backcolor, Legend)
         DSPSIM.DSPform.PlotFilterCombination(Define.LeftRMC_EQ)
     End Sub
 #End Region

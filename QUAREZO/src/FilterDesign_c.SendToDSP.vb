@@ -247,13 +247,13 @@ Partial Friend Class FilterDesign_c
     ' RWD code for debug, part 2 of 3:
 
     ' Dump array on screen, just for debug
-    Public Shared Sub Debug_DisplayArray(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal I_Start As Integer, ByVal I_End As Integer, ByVal Legent As String, ByVal DumpDataName As String)
+    Public Shared Sub Debug_DisplayArray(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal I_Start As Integer, ByVal I_End As Integer, ByVal Legend As String, ByVal DumpDataName As String)
         ' Prints nothing and exports nothing unless Debug_Flag is set.
         If Debug_Flag = True Then
             Dim I As Integer
             Dim J As Integer
             Console.WriteLine("===========================================")
-            Console.WriteLine(Legent)
+            Console.WriteLine(Legend)
             Console.WriteLine("Name=" & Array1.Name)
             Console.WriteLine("Type=" & SIG.GetArrayTypeName(Array1.Type))
             Console.WriteLine("Size=" & Array1.Signal.GetLength(1))

@@ -25,7 +25,7 @@ Public Class Plot1_c
         MyCursor.Enabled = True
         MyCursor.Visible = True
     End Sub
-    Friend Function PlotResponse(ByRef Array1 As SignalArray_t, ByVal Trace As Integer, ByVal Legent As String) As Integer
+    Friend Function PlotResponse(ByRef Array1 As SignalArray_t, ByVal Trace As Integer, ByVal Legend As String) As Integer
         Dim Samples As Integer = 0
         If Array1.Samples < 2 Then
             GraphObject.Parent.Text = Array1.Name & ". There is no data to plot"
@@ -57,11 +57,11 @@ Public Class Plot1_c
             Case Else
                 Exit Function
         End Select
-        If Legent.Length > 0 Then
+        If Legend.Length > 0 Then
             Dim Info As String
             If PlotOptions.Norm Then Info = "   Normalized" Else Info = ""
             Info = Info & "   Fs=" & Array1.Fs & "Hz"
-            GraphObject.Parent.Text = Legent & "    Xaxis=" & XLabel & "    Yaxis=" & YLabel & Info
+            GraphObject.Parent.Text = Legend & "    Xaxis=" & XLabel & "    Yaxis=" & YLabel & Info
         End If
         Return Samples
     End Function

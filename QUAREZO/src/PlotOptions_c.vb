@@ -9,10 +9,10 @@ Public Class PlotOptions_c
         If PlotOptions.StartFreq > PlotOptions.StopFreq Then
             ' The text handlers accept the two frequencies in any order, so they are put in order
             ' on close to keep StartFreq <= StopFreq.
-            Dim tempxxx As Double
-            tempxxx = PlotOptions.StartFreq
+            Dim OldStartFreq As Double
+            OldStartFreq = PlotOptions.StartFreq
             PlotOptions.StartFreq = PlotOptions.StopFreq
-            PlotOptions.StopFreq = tempxxx
+            PlotOptions.StopFreq = OldStartFreq
         End If
     End Sub
 

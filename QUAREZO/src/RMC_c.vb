@@ -20,8 +20,8 @@ Public Class RMC_c
     End Sub
 
 #Region "Graph and arrays"
-    Friend Function GraphSignalArray(ByRef Array1 As SignalArray_t, ByVal Trace As Integer, ByVal Legent As String) As Integer
-        Return Plotter.PlotResponse(Array1, Trace, Legent)
+    Friend Function GraphSignalArray(ByRef Array1 As SignalArray_t, ByVal Trace As Integer, ByVal Legend As String) As Integer
+        Return Plotter.PlotResponse(Array1, Trace, Legend)
     End Function
 
     Friend Sub Tarray_Plot()

@@ -99,7 +99,7 @@ Public Class Wave_c
 
     Friend Function SetUpFilingSystem(ByVal Root_Dir As String) As Boolean
         ' Any exception while building the names or creating the directories returns False.
-        On Error GoTo L0
+        On Error GoTo Failed
         SetUpFilingSystem = True
         If Root_Dir = "" Then
             RootDirectory = path & ""
@@ -145,7 +145,7 @@ Public Class Wave_c
             End If
         End If
         Exit Function
-L0:     Return False
+Failed: Return False
     End Function
 
     Friend Sub DefaultRMC()
@@ -602,7 +602,7 @@ L0:     Return False
         Return Gen.Samples
     End Function
 
-    Private Function FilrstOrderIntegrator(ByVal U As Double, ByVal A As Double, ByVal G As Double, ByRef Z As Double) As Double
+    Private Function FirstOrderIntegrator(ByVal U As Double, ByVal A As Double, ByVal G As Double, ByRef Z As Double) As Double
         Dim Result As Double
         Dim V As Double
         ' Leaky integrator v = U + A·z. For a constant U the steady-state gain is G/(1−A) when |A|
@@ -682,7 +682,7 @@ L0:     Return False
         ' Only sources 1 to 3 can play. Any other value fails here and jumps to cleanup.
         If Not PlaySelectedWave(SoundSource) Then
             SoundCalibrate = -1
-            GoTo L2
+            GoTo StopWave
         End If
         ' Nothing decrements Loop_Count in manual mode, or in auto mode with PIDloops ≤ 0. In
         ' those cases the loop runs until CalibrationStop clears CalibrationFlag.
@@ -732,7 +732,7 @@ L0:     Return False
                         PlaceMessage("Failed to calibrate")
                         VU_Meter_Level = 0
                         SoundCalibrate = -1
-                        GoTo L2
+                        GoTo StopWave
                     End If
                     If (VU_Level < HighLimit And VU_Level > LowLimit) Then
                         Loop_Count -= 1
@@ -751,7 +751,7 @@ L0:     Return False
         RMCparameters.MeasuredPeak = SIG.LinearToDB(SIG.AbsMinMax(SIG.SignalArrayMinMax(FilterDesign_c.Wav.Tarray, 0)).Value)
 ' Every exit path stops playback and releases the guard. CalibrationStopped is set to True last,
 ' so CalibrationStop reports True only after cleanup.
-L2:     FilterDesign_c.Wav.StopPlayWave()
+StopWave: FilterDesign_c.Wav.StopPlayWave()
         CalibrationFlag = False
         CalibrationStopped = True
     End Function
@@ -938,7 +938,7 @@ L2:     FilterDesign_c.Wav.StopPlayWave()
         Dim Value As Integer = -1
         Dim FileNumber As Integer = 0
         If Array1.Samples > 0 Then
-            On Error GoTo L0
+            On Error GoTo CloseFile
             FileNumber = FreeFile()
             If FileNumber > 0 Then
                 Dim I As Integer
@@ -993,7 +993,7 @@ L2:     FilterDesign_c.Wav.StopPlayWave()
                 Value = Array1.Samples
             End If
         End If
-L0:     If FileNumber > 0 Then FileClose(FileNumber)
+CloseFile: If FileNumber > 0 Then FileClose(FileNumber)
         Return Value
     End Function
 
@@ -1001,7 +1001,7 @@ L0:     If FileNumber > 0 Then FileClose(FileNumber)
         Dim A As Integer
         Dim Index As Integer
         Dim Wh As New WaveFileHeader_t
-        On Error GoTo L0
+        On Error GoTo Failed
         ' Writes a 16-bit stereo PCM file with the same sample on both channels. Values are
         ' multiplied by 32767·Scale and only the low 16 bits are stored, so inputs must stay
         ' within ±1/Scale or they wrap instead of clipping.
@@ -1035,14 +1035,14 @@ L0:     If FileNumber > 0 Then FileClose(FileNumber)
         Next
         System.IO.File.WriteAllBytes(Fname, Buffer)
         Return True
-L0:     Return False
+Failed: Return False
     End Function
 
     Friend Function ExportWaveArray(ByRef Array1() As Double, ByVal Fs As Double, ByVal Fname As String, ByVal PolarityFlags As UInt32) As Boolean
         Dim Number As Integer
         Dim Index As Integer
         Dim Wh As New WaveFileHeader_t
-        On Error GoTo L0
+        On Error GoTo Failed
         Wh.NumberOfChannels = 2
         Wh.BitsPerSample = 16
         Wh.SamplingFreq = CInt(CUInt(Fs))
@@ -1095,14 +1095,14 @@ L0:     Return False
         Next
         System.IO.File.WriteAllBytes(Fname, Buffer)
         Return True
-L0:     Return False
+Failed: Return False
     End Function
 
     Friend Function ExportWaveArray_old(ByRef Array1() As Double, ByVal Fs As Double, ByVal Fname As String) As Boolean
         Dim Number As Integer
         Dim Index As Integer
         Dim Wh As New WaveFileHeader_t
-        On Error GoTo L0
+        On Error GoTo Failed
         ' Works like ExportWaveArray without the polarity handling: the same sample goes to both
         ' channels.
         Wh.NumberOfChannels = 2
@@ -1133,7 +1133,7 @@ L0:     Return False
         Next
         System.IO.File.WriteAllBytes(Fname, Buffer)
         Return True
-L0:     Return False
+Failed: Return False
     End Function
 
     Friend Sub ExtractWaveHeader(ByRef WH As WaveFileHeader_t, ByRef Buffer() As Byte)
@@ -1767,31 +1767,31 @@ L0:     Return False
         If All_Or_Missing Or Not System.IO.File.Exists(ToneWaveFileName) Then
             If Not GenerateToneWave(RMCparameters.ToneAmplitude, ToneWaveFileName, 250) Then
                 Result = -21
-                GoTo L0
+                GoTo ReportError
             End If
             If Not GenerateToneWave(RMCparameters.ToneAmplitude, ToneWaveFileName2, 250, 80) Then
                 Result = -21
-                GoTo L0
+                GoTo ReportError
             End If
         End If
         PlaceMessage(". Tone File Ok", True)
         If Not System.IO.File.Exists(NoiseSignal_FileName) Then
             If Not GenerateNoiseSignal() Then
                 Result = -27
-                GoTo L0
+                GoTo ReportError
             End If
         End If
         PlaceMessage(". White Noise File Ok", True)
         If All_Or_Missing Or Not System.IO.File.Exists(SweepFileName) Then
             If Not GenerateSweepWave(False) Then
                 Result = -22
-                GoTo L0
+                GoTo ReportError
             End If
         End If
         PlaceMessage(". Sweep File Ok", True)
         If FilterDesign_c.Wav.LoadWaveFile(FilterDesign_c.Wav.Tarray, SweepFileName) <= 0 Then
             Result = -28
-            GoTo L0
+            GoTo ReportError
         End If
         If All_Or_Missing Or Not System.IO.File.Exists(SweepFFT_FileName) Then
             ' Samples is set to full capacity so the FFT covers all 16384 points, whatever length
@@ -1800,7 +1800,7 @@ L0:     Return False
             Tarray.Fs = RMCparameters.Fs
             If MakeSignalFFT_Files(Tarray, SweepFFT_FileName) = 0 Then
                 Result = -23
-                GoTo L0
+                GoTo ReportError
             End If
         End If
         PlaceMessage(". Sweep FFT File Ok", True)
@@ -1809,7 +1809,7 @@ L0:     Return False
             Tarray.Fs = RMCparameters.Fs
             If MakeFlippedFFT_File(Tarray) = 0 Then
                 Result = -24
-                GoTo L0
+                GoTo ReportError
             End If
         End If
         PlaceMessage(". Flipped Ref FFT File Ok", True)
@@ -1818,17 +1818,17 @@ L0:     Return False
             Tarray.Fs = RMCparameters.Fs
             If Not FilterDesign_c.MyRMC.SaveRMCparameters(RMC_Parameters_FileName) Then
                 Result = -26
-                GoTo L0
+                GoTo ReportError
             End If
         End If
         PlaceMessage(". RMC Parameters file Ok", True)
         If Not System.IO.File.Exists(CalibRef_FileName) Then
             Result = -25   'CalibRef_FileName file not found
-            GoTo L0
+            GoTo ReportError
         End If
         PlaceMessage(". Calibrated Ref FFT File Ok", True)
 ' Every path restores TextOnOff and clears the working arrays.
-L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(Result), True)
+ReportError: If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(Result), True)
         TextOnOff = NewTextOnOff
         FilterDesign_c.MyRMC.ClearAllArrays()
         Return Result
@@ -1860,7 +1860,7 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
             RMCparameters.LowSignalLevel = SaveSweepLowHz
             RMCparameters.HighSignalLevel = SaveSweepHighHz
             If Result >= 0 Then
-                Farray.Flags = &H2400
+                Farray.Flags = ArrayFlags.PLOT_SCALE Or ArrayFlags.FULL_RANGE_FFT
                 SIG.MultSignalArrayByK(Farray, 0.5 / AverageOnMagFromTo(Farray))
                 Farray.Scale = 0.5
                 RMCparameters.SystemDelay = RMCparameters.MeasuredDelay
@@ -1892,7 +1892,7 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
             RMCparameters.LowSignalLevel = SaveSweepLowHz
             RMCparameters.HighSignalLevel = SaveSweepHighHz
             If Result >= 0 Then
-                Farray.Flags = &H2400
+                Farray.Flags = ArrayFlags.PLOT_SCALE Or ArrayFlags.FULL_RANGE_FFT
                 ' The spectrum is scaled so its mean magnitude over 700–1800 Hz becomes 0.5, the
                 ' same normalisation used for the sweep reference files.
                 SIG.MultSignalArrayByK(Farray, 0.5 / AverageOnMagFromTo(Farray))
@@ -1932,17 +1932,17 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
             If Result.Count = 0 Then
                 If Not GenerateToneWave(0.9, SelectWaveFile(5), 1000) Then
                     Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
-                    GoTo L0
+                    GoTo RestoreVolumes
                 End If
                 ResultAtMax = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 If Not GenerateToneWave(0.5, SelectWaveFile(5), 1000) Then
                     Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
-                    GoTo L0
+                    GoTo RestoreVolumes
                 End If
                 ResultAtHalf = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 If Not GenerateToneWave(0.1, SelectWaveFile(5), 1000) Then
                     Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
-                    GoTo L0
+                    GoTo RestoreVolumes
                 End If
                 ResultAtMin = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 Slope = (ResultAtMax.Min - ResultAtMin.Min) / 0.8
@@ -1957,7 +1957,7 @@ L0:     If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(R
                 Result.Min = ResultAtMin.Min
             End If
         End If
-L0:     SetWaveOutVolumes(Volumes)
+RestoreVolumes: SetWaveOutVolumes(Volumes)
         Return Result
     End Function
 
@@ -1977,7 +1977,7 @@ L0:     SetWaveOutVolumes(Volumes)
                 If Result.Value >= AverageLevel Then
                     Result.Count = 0
                     Result.Index = 0
-                    GoTo L0
+                    GoTo Done
                 End If
                 Level *= 1.414
             End While
@@ -1985,7 +1985,7 @@ L0:     SetWaveOutVolumes(Volumes)
             Result.Count = CInt(FilterDesign_c.MRS.Noise_is_too_High)
             Result.Index = CInt(FilterDesign_c.MRS.Noise_is_too_High)
         End If
-L0:     Return Result
+Done: Return Result
     End Function
 
     Friend Function StartRMC(ByVal byteArray1 As Byte(), ByVal byteArray2 As Byte(), ByVal byteArray3 As Byte()) As Integer
@@ -2026,18 +2026,18 @@ L0:     Return Result
                 If FilterDesign_c.Get_RMC_Flag(RMCflags.Use_Sweep_Calibration) Then
                     If FilterDesign_c.Get_RMC_Flag(RMCflags.Use_PreCalibrate) Then
                         Result = -13
-                        GoTo L2
+                        GoTo Done
                     Else
                         Ref_FFT_File_Name = SweepFFT_FileName
-                        GoTo L0
+                        GoTo ResetArrays
                     End If
                 Else
                     Ref_FFT_File_Name = ""
-                    GoTo L0
+                    GoTo ResetArrays
                 End If
             Else
                 Result = -1
-                GoTo L2
+                GoTo Done
             End If
         End If
         ' Choosing the reference: without sweep calibration the room spectrum is used undivided.
@@ -2052,7 +2052,7 @@ L0:     Return Result
         Else
             Ref_FFT_File_Name = ""
         End If
-L0:     ResetSignalArrays()
+ResetArrays: ResetSignalArrays()
         DSPform.Send_RMC_EQ_Flat()
         Result = GetRoomFFT(Ref_FFT_File_Name, _
                                 True, _
@@ -2064,7 +2064,7 @@ L0:     ResetSignalArrays()
         FilterDesign_c.IncrementFileTag = ""
         If Result < 0 Then
             PlaceMessage(". Error: Code= " & Result, True)
-            GoTo L2
+            GoTo Done
         End If
         ' FlyTime in ms is the acoustic path: the measured delay minus the loop-back delay. For
         ' example, 12.5 − 4.0 = 8.5 ms, which is about 2.9 m at 346 m/s.
@@ -2079,7 +2079,7 @@ L0:     ResetSignalArrays()
         ' FFT_RESULTS holds up to 20 resonances: row 0 is frequency, row 1 is Q and row 2 is boost
         ' in dB.
         Result = FindResonances(FFT_RESULTS, Farray)
-        Farray.Flags = &H2000
+        Farray.Flags = ArrayFlags.PLOT_SCALE
         If FilterDesign_c.Get_RMC_Flag(RMCflags.CreateFiles) Then
             FileRoomFFT(Farray, 0, RMC_FFT_FileName)
             FileRoomFFT(Farray, 1, RoomWindowedFFT_FileName)
@@ -2123,9 +2123,9 @@ L0:     ResetSignalArrays()
             PlaceMessage(", non found", True)
         End If
 
-        ' Tarray is cleared only on this path. Error exits through L2 leave it as it was.
+        ' Tarray is cleared only on this path. Error exits through Done leave it as it was.
         FilterDesign_c.MyRMC.Clear_Array(FilterDesign_c.Wav.Tarray)
-L2:     Return Result
+Done: Return Result
     End Function
 
     ' BELOW ARE FUNCTIONS RELEVANT TO RMC
@@ -2175,7 +2175,7 @@ L2:     Return Result
                 If Result = 0 Then PlaceMessage(". Error: Reading captured file", True) _
                 Else PlaceMessage(". Error: Fs of captured file", True)
                 Result = CInt(MRS.Cannot_erase_old_capture)
-                GoTo L1
+                GoTo ClearFarray
             End If
             PlaceMessage(". FFT & Analyse", True)
             ' FirstTime is passed as FileResults, so only the first capture writes the time, raw
@@ -2183,7 +2183,7 @@ L2:     Return Result
             Result = ActionOnError(AnalyseErrorCode(AnalyseTimeSignal(Tarray, Farray, True, RMCorLoopBack, FirstTime)))
             If Result < 0 Then
                 PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorString(Result), True)
-                GoTo L1
+                GoTo ClearFarray
             End If
             ' Tarray is reused to hold the reference spectrum, so the time capture is gone after
             ' this point. Dividing by the reference removes the test signal's own spectrum from
@@ -2195,13 +2195,13 @@ L2:     Return Result
                     If SIG.DivSignalArrays(Farray, Tarray) = 0 Then
                         PlaceMessage(". Error: FFT division", True)
                         Result = CInt(MRS.UNABLE_TO_SAVE_DATA_FILE)
-                        GoTo L1
+                        GoTo ClearFarray
                     End If
 
                 Else
                     PlaceMessage(". Error: Ref-FFT not found", True)
                     Result = CInt(MRS.FFT_File_Not_Found)
-                    GoTo L1
+                    GoTo ClearFarray
                 End If
             End If
             ' Magnitudes (row 0 after the polar conversion) are summed up to SweepHighHz. Phase is
@@ -2236,11 +2236,11 @@ L2:     Return Result
         If FilterDesign_c.Get_RMC_Flag(RMCflags.CreateFiles) Then
             ExportArray(Farray, RoomFFT_FileName, False)
         End If
-        GoTo L2
+        GoTo Done
 ' Any failure clears Farray.
-L1:     SIG.ClearSignalArray(Farray)
+ClearFarray: SIG.ClearSignalArray(Farray)
 
-L2:     Return Result
+Done: Return Result
 
     End Function
 
@@ -2259,12 +2259,12 @@ L2:     Return Result
             If Result = 0 Then PlaceMessage(". Error: Reading captured file", True) _
             Else PlaceMessage(". Error: Fs of captured file", True)
             Result = CInt(MRS.READING_FILES)
-            GoTo L1
+            GoTo Done
         End If
         PlaceMessage(". FFT & Analyse", True)
         Result = ActionOnError(AnalyseErrorCode(AnalyseTimeSignal(Tarray, Farray, True, RMCorLoopBack)))
         If Result < 0 Then
-            GoTo L1
+            GoTo Done
         End If
         If Ref_FFT_File_Name.Length > 0 Then
             If FilterDesign_c.Wav.LoadArrayFromText(Tarray, Ref_FFT_File_Name, True) > 0 Then
@@ -2272,12 +2272,12 @@ L2:     Return Result
                 If SIG.DivSignalArrays(Farray, Tarray) = 0 Then
                     PlaceMessage(". Error: FFT division", True)
                     Result = CInt(MRS.UNABLE_TO_SAVE_DATA_FILE)
-                    GoTo L1
+                    GoTo Done
                 End If
             Else
                 PlaceMessage(". Error: Ref-FFT not found", True)
                 Result = CInt(MRS.FFT_File_Not_Found)
-                GoTo L1
+                GoTo Done
             End If
         End If
         If Scale_FFT Then
@@ -2290,7 +2290,7 @@ L2:     Return Result
                 ExportArray(Farray, RoomFFT_FileName, False)
             End If
         End If
-L1:     Return Result
+Done: Return Result
 
     End Function
 
@@ -2664,7 +2664,7 @@ L1:     Return Result
                         A += 1
                         If Not DSPform.Calculate_StoreFilter(N_L, Settings) Then
                             A = -A
-                            GoTo L0
+                            GoTo Done
                         End If
                         ' Combined mode stores the same filter in both banks, keeping N_L and N_S
                         ' in step.
@@ -2679,7 +2679,7 @@ L1:     Return Result
                         A += 1
                         If Not DSPform.Calculate_StoreFilter(N_L, Settings) Then
                             A = -A
-                            GoTo L0
+                            GoTo Done
                         End If
                         ResonanceFilters(I) = N_L
                         N_L += 1
@@ -2688,7 +2688,7 @@ L1:     Return Result
                         A += 1
                         If Not DSPform.Calculate_StoreFilter(N_S, Settings) Then
                             A = -A
-                            GoTo L0
+                            GoTo Done
                         End If
                         ResonanceFilters(I) = N_S
                         N_S += 1
@@ -2697,7 +2697,7 @@ L1:     Return Result
                             A += 1
                             If Not DSPform.Calculate_StoreFilter(N_L, Settings) Then
                                 A = -A
-                                GoTo L0
+                                GoTo Done
                             End If
                             DSPform.CopyFilterToFilter(N_L, N_S)
                             ResonanceFilters(I) = N_L
@@ -2709,7 +2709,7 @@ L1:     Return Result
             DSPform.PlotFilterCombination(ResonanceFilters)
         End If
 ' Returns the number of filters stored, or minus the count reached at the first filter that fails.
-L0:     Return A
+Done: Return A
     End Function
 
     Friend Function WaveCaptureForRMC(ByVal buffer As Byte(), ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Index As Integer) As Integer
@@ -2862,7 +2862,7 @@ L0:     Return A
             End If
             ' Loop-back runs (RMCorLoopBack False) stop here on a level fault, while RMC runs keep
             ' the warning and carry on. This exit also skips the type settings at the end.
-            If (Not RMCorLoopBack) And (AnalyseTimeSignal > 0) Then GoTo L0
+            If (Not RMCorLoopBack) And (AnalyseTimeSignal > 0) Then GoTo Done
 
             'FFT
             TakeFFT(Time_Array, FFT_Array, Get_RMC_Flag(RMCflags.UseRemoveDC), False)
@@ -2908,8 +2908,8 @@ L0:     Return A
         Time_Array.Type = CM_SIGNAL_MATHS_1.Define.SignalType.Time
         Time_Array.Flags = 0
         FFT_Array.Type = CM_SIGNAL_MATHS_1.Define.SignalType.FFT
-        FFT_Array.Flags = &H400
-L0:
+        FFT_Array.Flags = ArrayFlags.FULL_RANGE_FFT
+Done:
     End Function
 
     Friend Function AnalyseTimeSignal(ByRef Time_Array As CM_SIGNAL_MATHS_1.SignalArray_t, ByRef FFT_Array As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Align As Boolean, _
@@ -2935,7 +2935,7 @@ L0:
                 AnalyseTimeSignal = AnalyseTimeSignal Or RMCharacteristics.High_Signal
             End If
 
-            If (Not RMCorLoopBack) And (AnalyseTimeSignal > 0) Then GoTo L0
+            If (Not RMCorLoopBack) And (AnalyseTimeSignal > 0) Then GoTo Done
             'FFT
             TakeFFT(Time_Array, FFT_Array, Get_RMC_Flag(RMCflags.UseRemoveDC), False)
 
@@ -2964,7 +2964,7 @@ L0:
         Time_Array.Type = CM_SIGNAL_MATHS_1.Define.SignalType.Time
         Time_Array.Flags = 0
         FFT_Array.Type = CM_SIGNAL_MATHS_1.Define.SignalType.FFT
-        FFT_Array.Flags = &H400
+        FFT_Array.Flags = ArrayFlags.FULL_RANGE_FFT
         System.IO.File.Delete(RoomTime_FileName)
         System.IO.File.Delete(RoomRawFFT_FileName)
         System.IO.File.Delete(Correlation_FileName)
@@ -2973,14 +2973,14 @@ L0:
             ExportArray(FFT_Array, RoomRawFFT_FileName, False)
             ExportArray(Correlation_Array, Correlation_FileName, False)
         End If
-L0:
+Done:
     End Function
 
     Friend Function ExportWaveSignalArray(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal Fname As String) As Boolean
         Dim A As Integer
         Dim Index As Integer
         Dim Wh As New WaveFileHeader_t
-        On Error GoTo L0
+        On Error GoTo Failed
         Wh.NumberOfChannels = 2
         Wh.BitsPerSample = 16
         Wh.SamplingFreq = CInt(CUInt(Array1.Fs))
@@ -3009,7 +3009,7 @@ L0:
         Next
         System.IO.File.WriteAllBytes(Fname, Buffer)
         Return True
-L0:     Return False
+Failed: Return False
     End Function
 
     Friend Function Correlate_new(ByRef FFTarray As CM_SIGNAL_MATHS_1.SignalArray_t, ByRef Corr As CM_SIGNAL_MATHS_1.SignalArray_t) As CM_SIGNAL_MATHS_1.Define.ValueIndex_t
@@ -3231,7 +3231,7 @@ L0:     Return False
             H.Fbin = Darray.Fbin
             H.Fs = Darray.Fs
             H.Type = CM_SIGNAL_MATHS_1.Define.SignalType.FFT_Polar
-            H.Flags = &H8000
+            H.Flags = ArrayFlags.IGNORE_DB
             H.Scale = 1
             H.Name = "Delta FFT"
             FileSingleArrayData(Derivative, H, RoomDeltaFFT_FileName)
@@ -3457,7 +3457,7 @@ L0:     Return False
         C = AverageFromTo(Darray)
         MedianArray(0) = C.real
         MedianArray(1) = C.imag
-        Darray.Flags = Darray.Flags Or &H2000
+        Darray.Flags = Darray.Flags Or ArrayFlags.PLOT_SCALE
         RMCparameters.MeasuredMedian = SIG.LinearToDB(MedianArray(1))
         ' With the flag set, a median from an earlier run (any value above −100 dB) replaces the
         ' measured one. Otherwise the measured median is stored for next time.
@@ -3517,7 +3517,7 @@ L0:     Return False
                         PrintLine(File_No, "-     Exit: Too many resonances    -")
                         PrintLine(File_No, "------------------------------------")
                     End If
-                    GoTo L0
+                    GoTo CloseFile
                 End If
                 If File_No > 0 Then
                     ' Only candidates with at least half the required delta slope are logged,
@@ -3542,7 +3542,7 @@ L0:     Return False
                 End If
             End If
         Next
-L0:     If File_No > 0 Then
+CloseFile: If File_No > 0 Then
             PrintLine(File_No, "Total Valid Resonances=" & AnalyseDeltaFFT)
             FileClose(File_No)
         End If
@@ -3580,7 +3580,7 @@ L0:     If File_No > 0 Then
     End Sub
 
     Friend Sub TakeFFT(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal RemoveDC As Boolean, ByVal UseWindow As Boolean)
-        If Array1.Samples <= 0 Then GoTo L1
+        If Array1.Samples <= 0 Then GoTo ClearArray
         Dim Temp As CM_SIGNAL_MATHS_1.Define.Power_Of_2 = SIG.PWRof2(CInt(Array1.Samples))
         Dim I As Integer
         ' Samples is raised to the power of two from PWRof2, and Fbin follows from it: 8000/16384
@@ -3604,9 +3604,9 @@ L0:     If File_No > 0 Then
         End If
         Array1.Type = CM_SIGNAL_MATHS_1.Define.SignalType.FFT     'swapped April 13,2010 from FFTpolar
         Array1.Fbin = Array1.Fs / Array1.Samples
-        Array1.Flags = Array1.Flags Or &H400
+        Array1.Flags = Array1.Flags Or ArrayFlags.FULL_RANGE_FFT
         Exit Sub
-L1:     SIG.ClearSignalArray(Array1)
+ClearArray: SIG.ClearSignalArray(Array1)
     End Sub
 
     Friend Function MakeSignalFFT_Files(ByRef Array1 As CM_SIGNAL_MATHS_1.SignalArray_t, ByVal FileName As String) As Integer
@@ -3620,7 +3620,7 @@ L1:     SIG.ClearSignalArray(Array1)
                 ' value. GetRoomFFT divides capture spectra by this file.
                 SIG.MultSignalArrayByK(Farray, 0.5 / AverageOnMagFromTo(Farray))
                 Farray.Scale = 0.5
-                FilterDesign_c.Wav.Farray.Flags = &H2400
+                FilterDesign_c.Wav.Farray.Flags = ArrayFlags.PLOT_SCALE Or ArrayFlags.FULL_RANGE_FFT
                 RetVal = ExportArray(FilterDesign_c.Wav.Farray, FileName, False)
             End If
         Catch ex As Exception
@@ -3639,7 +3639,7 @@ L1:     SIG.ClearSignalArray(Array1)
             TakeFFT(Farray, True, False)
             SIG.MultSignalArrayByK(Farray, 0.5 / AverageOnMagFromTo(Farray))
             Farray.Scale = 0.5
-            Farray.Flags = &H2400
+            Farray.Flags = ArrayFlags.PLOT_SCALE Or ArrayFlags.FULL_RANGE_FFT
             RetVal = ExportArray(FilterDesign_c.Wav.Farray, FlipFFTrefFileName, False)
         End If
         Return RetVal
