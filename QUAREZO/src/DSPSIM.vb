@@ -468,11 +468,8 @@ Public Class DSPSIM
     End Sub
 
     Public Function LoadLinearFreq(ByVal Start_Hz As Double, ByVal End_Hz As Double, ByRef Array1(,) As Double) As Integer
-        Dim N As Integer
-
         CheckFarray(Array1, Start_Hz, End_Hz)
-        N = DSPform.IIRfreq.LinearFreq(Start_Hz, End_Hz, MyFs, Array1)
-        Return N
+        Return DSPform.IIRfreq.LinearFreq(Start_Hz, End_Hz, MyFs, Array1)
     End Function
 
     Public Function LoadLog10Freq(ByVal Start_Hz As Double, ByVal End_Hz As Double, ByRef Array1(,) As Double) As Integer

@@ -8,19 +8,6 @@ Imports CM_SIGNAL_MATHS_1
 Partial Friend Class FilterDesign_c
     Inherits System.Windows.Forms.Form
 
-#Region "Internal Variables"
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#End Region
-
-#Region "Properties"
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#End Region
-
-
     ''' <summary>
     ''' Returns the flag's previous state. A VB True is all ones, so "TrueFalse And Flag" gives
     ''' Flag when set and 0 when cleared; other bits of Parameter are kept.
@@ -37,19 +24,13 @@ Partial Friend Class FilterDesign_c
         Return OldState
     End Function
     Friend Shared Function GetFlag(ByRef Parameter As UInt32, ByVal Flag As UInt32) As Boolean 'Apply on Flags in Generic.vb
-        Dim Result As Boolean
-
-        Result = (Parameter And Flag) <> 0
-        Return Result 'This is the way to return result.
+        Return (Parameter And Flag) <> 0
     End Function
     ''' <summary>
     ''' Reads the shared RMCparameters options, not a per-form copy.
     ''' </summary>
     Friend Shared Function Get_RMC_Flag(ByVal Flag As UInt32) As Boolean
-        Dim RMCflagResult As Boolean
-
-        RMCflagResult = (RMCparameters.OptionsFlags And Flag) <> 0
-        Return RMCflagResult 'This is the way to return result.
+        Return (RMCparameters.OptionsFlags And Flag) <> 0
     End Function
     ''' <summary>
     ''' CInt(OnOff) is -1 or 0, so the And leaves just Flag or nothing; returns the state before
@@ -64,10 +45,7 @@ Partial Friend Class FilterDesign_c
         Return RMCflagResult 'This is the way to return result.
     End Function
     Friend Shared Function Get_Array_Flag(ByRef Array1 As SignalArray_t, ByVal Flag As UInt32) As Boolean 'Applied on Flags in SignalArray_cx
-        Dim IsSet As Boolean
-
-        IsSet = (Array1.Flags And Flag) <> 0
-        Return IsSet 'This is the way to return result.
+        Return (Array1.Flags And Flag) <> 0
     End Function
     ''' <summary>
     ''' Same pattern as SetGetFlag, applied to the array's Flags; returns the old state.

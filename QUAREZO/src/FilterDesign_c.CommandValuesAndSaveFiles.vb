@@ -6,12 +6,6 @@ Imports CM_SIGNAL_MATHS_1
 Partial Class FilterDesign_c
     Inherits System.Windows.Forms.Form
     'This file contains methods to handle filters and DSP parameters
-#Region "Variables"
-#End Region
-
-#Region "Declarations"
-#End Region
-
     Private Function SetPolarity(ByVal X As Double, ByVal UserCommand As String, ByVal Pol As String) As Double
         ' "+" is tested first, so if both signs are present the result is positive.
         If InStr(UserCommand, Pol & "+", CompareMethod.Text) > 0 Then
@@ -47,7 +41,7 @@ Partial Class FilterDesign_c
             ' The result is True even when the filter number is rejected. In that case the bank
             ' transfer is skipped.
             If CheckFilterNumber(FilterNumber) Then
-                Fnumber.Value = CDec(FilterNumber)
+                Fnumber.Value = FilterNumber
                 SelectedFilterNumber = FilterNumber
                 Call TransferFromBlockToBank(FilterNumber)
             End If
@@ -100,12 +94,12 @@ Partial Class FilterDesign_c
                     ' the same as an explicit 0.
                     Get_Value = Val(Mid(CommandLine, Start + 1)) 'reads NUMERIC
                 Else
-                    Dim Temp As Object = Mid(CommandLine, Start + 1)
+                    Dim Temp As String = Mid(CommandLine, Start + 1)
                     If Temp.Length > 0 Then
                         Try
                             ' Any text after the hex digits makes the conversion throw, and the
                             ' value then stays 0.
-                            Get_Value = Convert.ToInt32(CStr(Temp), 16)
+                            Get_Value = Convert.ToInt32(Temp, 16)
                         Catch ex As Exception
                         End Try
                     End If

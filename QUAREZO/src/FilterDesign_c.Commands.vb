@@ -68,7 +68,7 @@ Partial Friend Class FilterDesign_c
                     i = Get_Value(UserCommand, "PORT", True)
                     ' Only a positive PORT value changes the address. Zero or a failed parse keeps
                     ' the current port.
-                    If i > 0 Then PortAddress = CInt(i)
+                    If i > 0 Then PortAddress = i
                 End If
 
                 Return CommandMessage("LPT Port = " & Hex(PortAddress), Sender)

@@ -890,7 +890,7 @@ Partial Friend Class FilterDesign_c
                 OutputParameterToAddress(DSPSIM.DSPform.Fbank.Coeff(FilterNumber, Define.ABindexing(index)), BaseAddress + index)
             Next
             ' Bit 9 is ORed in for this write only and SPIR1 keeps its value.
-            OutR1(SPIR1 Or CUShort(512))
+            OutR1(SPIR1 Or 512US)
         End If
     End Sub
 #End Region

@@ -24,7 +24,7 @@ Partial Friend Class FilterDesign_c
                 ' Address BaseAddress + K takes FilterCoeff(Define.ABindexing(K)), so the order of
                 ' the caller's array need not match the address order.
                 OutputParameterToAddress(FilterCoeff(Define.ABindexing(K)), BaseAddress + K)
-                K += CType(1, UInt16)
+                K += 1
             End While
 
             'Tell the DSP to map the new filter coefficients

@@ -63,7 +63,7 @@ Partial Public Class RMCoptions_c
         If Not EnableEvents Then Exit Sub
         Dim Boxes As New List(Of CheckBox)(FilterBoxes())
         Dim FilterNumber As Integer = If(sender Is RightFilters, 15, Boxes.IndexOf(CType(sender, CheckBox)) + 1)
-        SetGetFlag(RMCparameters.UseFilters, 1UI << (FilterNumber - 1), CType(sender, Object).Checked)
+        SetGetFlag(RMCparameters.UseFilters, 1UI << (FilterNumber - 1), sender.Checked)
     End Sub
 
     ''' <summary>

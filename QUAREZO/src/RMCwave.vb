@@ -713,7 +713,7 @@ Failed: Return False
                 DerivState = MidLimit - VU_Level
                 ' Anti-windup: the error is accumulated only while the last output was below 1,
                 ' and the sum is held within 0..LimitOfTries.
-                If Integrated < 1 Then ErrorSignal += DerivState : ErrorSignal = Limiter(ErrorSignal, CDbl(LimitOfTries), 0)
+                If Integrated < 1 Then ErrorSignal += DerivState : ErrorSignal = Limiter(ErrorSignal, LimitOfTries, 0)
                 Integrated = (ErrorSignal * RMCparameters.IntegralGain + DerivState * _
                         RMCparameters.PropGain + VolumeChange * RMCparameters.DerivGain)
                 ' The controller output is smoothed again (Alfa 0.8) before it sets the volume,
@@ -1931,24 +1931,24 @@ ReportError: If Result < 0 Then PlaceMessage(FilterDesign_c.MyRMC.GetRMCerrorStr
             Result.Count = AdjustLevel(0.9, 0.5, 250).Count
             If Result.Count = 0 Then
                 If Not GenerateToneWave(0.9, SelectWaveFile(5), 1000) Then
-                    Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
+                    Result.Count = FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD
                     GoTo RestoreVolumes
                 End If
                 ResultAtMax = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 If Not GenerateToneWave(0.5, SelectWaveFile(5), 1000) Then
-                    Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
+                    Result.Count = FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD
                     GoTo RestoreVolumes
                 End If
                 ResultAtHalf = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 If Not GenerateToneWave(0.1, SelectWaveFile(5), 1000) Then
-                    Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
+                    Result.Count = FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD
                     GoTo RestoreVolumes
                 End If
                 ResultAtMin = ListenTheRoom(CaptureWave(5, 0), Tarray, 5, False, 0)
                 Slope = (ResultAtMax.Min - ResultAtMin.Min) / 0.8
                 RMCparameters.MeasuredLinearity = Math.Abs(SIG.LinearToDB(ResultAtHalf.Min / (Slope * 0.5)))
                 If RMCparameters.MeasuredLinearity > Math.Abs(Linearity_in_DB) Then
-                    Result.Count = CInt(FilterDesign_c.MRS.LINEARITY_IS_TOO_LOW)
+                    Result.Count = FilterDesign_c.MRS.LINEARITY_IS_TOO_LOW
                 Else
                     Result.Count = 0
                 End If
@@ -1965,7 +1965,7 @@ RestoreVolumes: SetWaveOutVolumes(Volumes)
         Dim Result As New CM_SIGNAL_MATHS_1.Define.ValueIndex_t
         Dim Level As Double
         If Not GenerateToneWave(WaveLevel, SelectWaveFile(5), CUInt(TimeDuration)) Then
-            Result.Count = CInt(FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD)
+            Result.Count = FilterDesign_c.MRS.UNABLE_TO_WRITE_TO_HD
         Else
             ' The volume ramps up from −96 dB in steps of ×1.414 (about 3 dB). That gives at most
             ' 32 settings, the last near −2.7 dB.
@@ -1982,8 +1982,8 @@ RestoreVolumes: SetWaveOutVolumes(Volumes)
                 Level *= 1.414
             End While
             ' Running out of steps returns Noise_is_too_High in both Count and Index.
-            Result.Count = CInt(FilterDesign_c.MRS.Noise_is_too_High)
-            Result.Index = CInt(FilterDesign_c.MRS.Noise_is_too_High)
+            Result.Count = FilterDesign_c.MRS.Noise_is_too_High
+            Result.Index = FilterDesign_c.MRS.Noise_is_too_High
         End If
 Done: Return Result
     End Function
