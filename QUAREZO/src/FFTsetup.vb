@@ -8,13 +8,13 @@ Public Class FFTsetup
         DSPSIM.RMCparameters.SpectralWindow = CUInt(SpectralWindowSelect.SelectedIndex)
         ' Only Gauss (index 3) stores beta; other windows keep the previous value. Val gives 0 for
         ' non-numeric text.
-        If (DSPSIM.RMCparameters.SpectralWindow = 3UL) Then DSPSIM.RMCparameters.SpectralBeta = Math.Abs(Val(WindowBeta.Text))
+        If (DSPSIM.RMCparameters.SpectralWindow = 3) Then DSPSIM.RMCparameters.SpectralBeta = Math.Abs(Val(WindowBeta.Text))
     End Sub
 
     Private Sub FFTsetup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FFTscaling.Text = FilterDesign_c.MyFormat(DSPSIM.RMCparameters.FFTscale)
         WindowBeta.Text = FilterDesign_c.MyFormat(DSPSIM.RMCparameters.SpectralBeta)
-        SpectralWindowSelect.SelectedIndex = CInt(FilterDesign_c.MyFormat(CDbl(DSPSIM.RMCparameters.SpectralWindow)))
+        SpectralWindowSelect.SelectedIndex = DSPSIM.RMCparameters.SpectralWindow
         SetBetaBox()
     End Sub
 
