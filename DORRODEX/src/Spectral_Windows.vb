@@ -68,12 +68,11 @@ Public Class Spectral_Windows
     End Structure
 
     '--------------------------------------------------------------------------
-    '              S U B / F U N C T I O N   D E Q U A R A T I O N I Z A N T S
+    '              S U B / F U N C T I O N   D E C L A R A T I O N S
 
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Function SpectralWin_Version() As String
-        Dim A As String = "Version: 1.1, Date: Oct/31/2005, by Alex Rivera"
-        Return A
+        Return "Version: 1.1, Date: Oct/31/2005, by Alex Rivera"
     End Function
 
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -104,7 +103,7 @@ Public Class Spectral_Windows
         den = 2 * Math.PI / (N - 1)
         Hann = 0
         For i = 0 To N - 1
-            fY = 0.5 * (1 - CDbl(Math.Cos(den * i)))
+            fY = 0.5 * (1 - Math.Cos(den * i))
             Harray(i) = fY
             Hann += fY
         Next
@@ -265,14 +264,11 @@ Public Class Spectral_Windows
     Function WFFT(ByRef Farray(,) As Double, ByVal Log2n As Integer, ByVal Scale As Double) As Integer
         Dim i As Integer
         Dim nbins As Integer
-        Dim norm As Double
-        Dim angle As Double
         nbins = F_F_T(Farray, Log2n)
         ' Scale is applied in both directions, and the inverse is also divided by nbins.
         If Math.Sign(Log2n) < 0 Then
             Scale /= nbins
         End If
-        angle = 2 * Math.PI / nbins
         For i = 0 To nbins - 1
             Farray(REAL, i) *= Scale
             Farray(IMAG, i) *= Scale
@@ -480,7 +476,7 @@ Public Class Spectral_Windows
     '           Array2 = Array of reals, time alternating                                                  
     ' Returns : Index of the correlation peak; Result holds the normalized correlation.
     Function CorrelateArrays(ByRef Array1(,) As Double, ByRef Array2(,) As Double, ByRef Result(,) As Double, ByVal Points As Integer) As Integer
-        Dim i, ind As Integer
+        Dim i As Integer
         Dim ArrayTemp(,) As Double
         Dim Scale, MaxValue, bins, sign As Double
 
@@ -522,7 +518,7 @@ Public Class Spectral_Windows
         MaxValue = 0
         CorrelateArrays = 0
         For i = 0 To Points - 1
-            Result(REAL, i) = Math.Sqrt((CDbl(Result(REAL, i)) * Result(REAL, i)) + (Result(IMAG, i) * Result(IMAG, i)))
+            Result(REAL, i) = Math.Sqrt((Result(REAL, i) * Result(REAL, i)) + (Result(IMAG, i) * Result(IMAG, i)))
             Result(IMAG, i) = 0
             ' The strict > keeps the earliest index when peaks tie.
             If Result(REAL, i) > MaxValue Then
