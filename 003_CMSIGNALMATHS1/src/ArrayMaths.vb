@@ -91,7 +91,7 @@ Public Class ArrayMaths
 
     Public Function RotateByTheta(X As Complex_t, ThetaRads As Double) As Complex_t
         ' Going through polar form keeps the magnitude, and a zero input stays zero.
-        RotateByTheta = PolarToComplex(MagComplex(X), PhaseComplex(X) + CDbl(ThetaRads))
+        RotateByTheta = PolarToComplex(MagComplex(X), PhaseComplex(X) + ThetaRads)
     End Function
 
     Public Function LinearToDB(LinearValue As Double) As Double
@@ -172,7 +172,7 @@ Public Class ArrayMaths
             Array1.Samples = SignalLinearToDB.Count
             ' CInt(True) is -1 with all bits set, so And keeps the NORMALISED bit only when Norm
             ' is True. CInt(False) is 0 and drops it. The LOG bit is always included.
-            SetFlags = CUInt(CInt(COMPLEX_BIT_LOG) Or (CInt(COMPLEX_BIT_NORMALISED) And CInt(Norm)))
+            SetFlags = CUInt(COMPLEX_BIT_LOG Or (COMPLEX_BIT_NORMALISED And CInt(Norm)))
             ' Clearing and then OR-ing the same mask gives the same result as Flags Or SetFlags.
             ' So a NORMALISED bit already set stays set when Norm is False.
             Array1.Flags = CInt((Array1.Flags And (Not SetFlags)) Or SetFlags)
@@ -1090,7 +1090,7 @@ Public Class ArrayMaths
         MinToValueIndex.Count = MinMax.Count
     End Function
 
-    Public Sub ZeroMinMaX(ByRef MinMax As MinMax_t)
+    Public Sub ZeroMinMax(ByRef MinMax As MinMax_t)
         MinMax.Max = 0.0#
         MinMax.IndexMax = 0
         MinMax.Min = 0.0#
@@ -1194,7 +1194,7 @@ Public Class ArrayMaths
             EndIndex = Shortest(Array1.Samples - 1, EndIndex)
             SignalArrayMinMax = ArrayMinMax(Array1.Signal, REAL_OR_IMAG, StartIndex, EndIndex)
         Else
-            ZeroMinMaX(SignalArrayMinMax)
+            ZeroMinMax(SignalArrayMinMax)
         End If
     End Function
 
@@ -1234,7 +1234,7 @@ Public Class ArrayMaths
             MagArrayMinMax.Max = Math.Sqrt(MagArrayMinMax.Max)
             MagArrayMinMax.Min = Math.Sqrt(MagArrayMinMax.Min)
         Else
-            ZeroMinMaX(MagArrayMinMax)
+            ZeroMinMax(MagArrayMinMax)
         End If
     End Function
 
@@ -1254,7 +1254,7 @@ Public Class ArrayMaths
 
             MagSignalMinMax = MagArrayMinMax(Array1.Signal, StartIndex, EndIndex)
         Else
-            ZeroMinMaX(MagSignalMinMax)
+            ZeroMinMax(MagSignalMinMax)
         End If
     End Function
 
@@ -1337,7 +1337,7 @@ Public Class ArrayMaths
         NormArray = AbsMinMax(ArrayMinMax(Array1, REAL_OR_IMAG, StartIndex, EndIndex))
         If NormArray.Count > 0 And NormArray.Value <> 0 Then
             NormFactor = 1 / NormArray.Value
-            For Ind_t = 0 To CInt(NormArray.Count) - 1
+            For Ind_t = 0 To NormArray.Count - 1
                 Array1(REAL_OR_IMAG, Ind_t) *= NormFactor
             Next
         Else
@@ -1363,11 +1363,11 @@ Public Class ArrayMaths
         End If
 
         ' An empty signal gives Count 0, so Samples becomes 0 and the whole buffer is cleaned.
-        Array1.Samples = CInt(MagNormSignal.Count)
+        Array1.Samples = MagNormSignal.Count
 
         ' The NORMALISED bit is set even when nothing was scaled, i.e. for an empty or all-zero
         ' signal.
-        Array1.Flags = (Array1.Flags And (Not CInt(COMPLEX_BIT_NORMALISED))) Or CInt(COMPLEX_BIT_NORMALISED)
+        Array1.Flags = (Array1.Flags And (Not COMPLEX_BIT_NORMALISED)) Or COMPLEX_BIT_NORMALISED
 
         CleanSignalArray(Array1)
     End Function
@@ -1502,8 +1502,7 @@ Public Class ArrayMaths
         Destination.Fs = Source.Fs
         Destination.Fbin = Source.Fbin
 
-        Const CLR_CTRL_FLAGS As Integer = CInt(COMPLEX_BIT_NORMALISED) Or CInt(COMPLEX_BIT_LOG) Or
-                                          CInt(RADIANS_OR_DEGREES)
+        Const CLR_CTRL_FLAGS As Integer = COMPLEX_BIT_NORMALISED Or COMPLEX_BIT_LOG Or RADIANS_OR_DEGREES
         ' Keep only the control bits, then copy them over the source flags
         Flags = Flags And CLR_CTRL_FLAGS
         ' Source.Flags And Not Flags Or Flags equals Source.Flags Or Flags. A control bit not set
@@ -1512,7 +1511,7 @@ Public Class ArrayMaths
 
         ' Samples follows the converted count, so an empty Source leaves Destination with Samples
         ' 0 and a fully zeroed buffer.
-        Destination.Samples = CInt(CartesianToMagnitudeSignal.Count)
+        Destination.Samples = CartesianToMagnitudeSignal.Count
         CleanSignalArray(Destination)
 
     End Function
@@ -1806,7 +1805,7 @@ Public Class ArrayMaths
             End If
             ' The threshold is scaled by the window length so it compares against a window sum
             ' rather than a mean.
-            Threshold *= CDbl(SumSamples)
+            Threshold *= SumSamples
 
             For ind1 = start_ind To end_ind - SumSamples - 1
                 AbsAverageInMargins.Value = 0

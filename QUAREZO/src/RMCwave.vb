@@ -2445,7 +2445,7 @@ Done: Return Result
 
         Else
             ' A failed capture gives zero levels and a Scale of 0.
-            SIG.ZeroMinMaX(Success)
+            SIG.ZeroMinMax(Success)
             Array1.Scale = 0
         End If
         If LinLog Then
