@@ -1,7 +1,5 @@
 namespace AxiPlotLibrary
 {
-	using System.Windows.Forms;
-
 	/// <summary>
 	/// Handler for an event whose argument type carries the event's data; the sender is the control
 	/// that raised it, typed as object so any listener can match this signature.
