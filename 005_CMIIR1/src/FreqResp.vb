@@ -228,9 +228,7 @@ Public Class FreqResp
     End Function
     Private Function FreqOnZ(ByVal AB() As Double, ByVal Fs As Double,
       ByRef Array1(,) As Double) As Integer
-        Dim EndIndex = Array1.GetLength(1) - 1
-        '
-        Return FreqOnZ(AB, Fs, Array1, EndIndex)
+        Return FreqOnZ(AB, Fs, Array1, Array1.GetLength(1) - 1)
     End Function
     '
     Private Function Divide(ByVal X As Complex_t, ByVal Y As Complex_t) As Complex_t
@@ -301,12 +299,11 @@ Public Class FreqResp
         If EndIndex > Farray.GetLength(1) - 1 Then
             EndIndex = Farray.GetLength(1) - 1
         End If
-        ' Row 2 is read directly. In effect only the first pair decides: a later drop stops the
-        ' scan but keeps True. A freshly allocated array therefore returns False and gets a new
-        ' grid.
+        ' Only the first pair of frequencies decides: a later drop stops the scan but keeps True.
+        ' A freshly allocated array therefore returns False and gets a new grid.
         If Farray.GetLength(0) > 2 Then
             For i = 1 To EndIndex
-                If Farray(2, i - 1) >= Farray(2, i) Then
+                If Farray(COMPLEX.Freq, i - 1) >= Farray(COMPLEX.Freq, i) Then
                     Exit For
                 Else
                     Changed = True
@@ -318,8 +315,7 @@ Public Class FreqResp
     '
     Private Function CheckFreq(ByRef Farray(,) As Double) As Boolean
         '
-        Dim EndIndex = Farray.GetLength(1) - 1
-        Return CheckFreq(Farray, EndIndex)
+        Return CheckFreq(Farray, Farray.GetLength(1) - 1)
     End Function
     '
     Public Function CartesianToPolar(ByRef Farray(,) As Double, ByVal Mode As Integer) As MinMax_t
@@ -348,7 +344,7 @@ Public Class FreqResp
             Arg2 = Math.Sqrt(Farray(COMPLEX.Real, K) * Farray(COMPLEX.Real, K) +
                 Farray(COMPLEX.Imag, K) * Farray(COMPLEX.Imag, K))
             ' Y = Atan2 (Y / X)  -> avoid the Ambiguities: it is Null=0/0
-            Farray(1, K) = System.Math.Atan2(Farray(COMPLEX.Imag, K), Farray(COMPLEX.Real, K)) * AngleScale
+            Farray(COMPLEX.Imag, K) = System.Math.Atan2(Farray(COMPLEX.Imag, K), Farray(COMPLEX.Real, K)) * AngleScale
             ' x = Arg2 = R = SQRT(X * X + Y * Y ) = Sqrt (Arg2)
             Farray(COMPLEX.Real, K) = Arg2
             ' Max / Min
@@ -366,7 +362,7 @@ Public Class FreqResp
         If (Mode And 4) <> 0 Then
             Factor = 1.0 / Max.Max
             For K = 0 To Farray.GetLength(1) - 1
-                Farray(0, K) *= Factor
+                Farray(COMPLEX.Real, K) *= Factor
             Next
             Max.Max *= Factor : Max.Min *= Factor
         End If
@@ -376,10 +372,10 @@ Public Class FreqResp
             Factor = Max.Max * 0.00001
             For K = 0 To Farray.GetLength(1) - 1
                 ' Minimum check
-                If Farray(0, K) < Factor Then
-                    Farray(0, K) = Factor
+                If Farray(COMPLEX.Real, K) < Factor Then
+                    Farray(COMPLEX.Real, K) = Factor
                 End If
-                Farray(0, K) = 20 * Math.Log10(Farray(0, K))
+                Farray(COMPLEX.Real, K) = 20 * Math.Log10(Farray(COMPLEX.Real, K))
             Next
             Max.Max = 20 * Math.Log10(Max.Max)
             If Max.Min < Factor Then

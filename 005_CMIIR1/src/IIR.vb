@@ -10,9 +10,8 @@ Public Class IIR
     End Sub
     '
     Public Function IIR_Version() As String
-        Dim Version As String = "Version: 1.4, " _
+        Return "Version: 1.4, " _
            & "Date: August-01-2005, Author: Jordan Avery"
-        Return Version
     End Function
 
     Public Sub CalculateIIR(ByVal Type As Integer,
@@ -217,8 +216,8 @@ Public Class IIR
         SamplingFrequency = Fs
         ' The end is rounded to an Integer: 48000 gives 22857. A start left above the end becomes
         ' half the end.
-        If (EndingFreq > (Fs / 2.1)) Then
-            EndingFreq = Fs / 2.1
+        If (EndingFreq > (Fs / Define.FS_RATIO)) Then
+            EndingFreq = Fs / Define.FS_RATIO
         End If
         If (StartingFreq > EndingFreq) Then
             StartingFreq = EndingFreq / 2
