@@ -408,7 +408,7 @@ namespace UtilitiesLibrary
             get
             {
                 // Filled by sysAlignment, with the speaker in payload0 and one 3-byte coefficient
-                // in payload1..3. sinElCommands command 8 also returns this frame, but with only
+                // in payload1..3. sinElCommands command systemAlign also returns this frame, but with only
                 // payload0 set.
                 return dataHeader + dataSend + requestId + attemptId + sysCat + alignType +
                             payload0 + payload1 + payload2 + payload3 + payload4 + payload5 +
@@ -1461,14 +1461,14 @@ namespace UtilitiesLibrary
             payload25 = " " + "00";
 
             string temp = "";
-            // Any command other than 39 or 42 returns an empty string. The ids have still been
+            // Any command other than linkUPXoverLP or linkUPXoverHP returns an empty string. The ids have still been
             // incremented and the payload overwritten.
-            switch (command)
+            switch ((commands)command)
             {
-                case 39:   // Sets the low pass crossover
+                case commands.linkUPXoverLP:   // Sets the low pass crossover
                     temp = LinkUpSubXoverLP;
                     break;
-                case 42:   // Sets the high pass crossover
+                case commands.linkUPXoverHP:   // Sets the high pass crossover
                     temp = LinkUpSubXoverHP;
                     break;
             }
@@ -1542,14 +1542,14 @@ namespace UtilitiesLibrary
 
 
             string temp = "";
-            // Command numbers other than 28 and 53 return an empty string without any message,
+            // Commands other than linkUpRmcFilter and rmcFilter return an empty string without any message,
             // even though the ids may already have advanced.
-            switch (commandNumber)
+            switch ((commands)commandNumber)
             {
-                case 28:
+                case commands.linkUpRmcFilter:
                     temp = LinkUpRMCFilter;
                     break;
-                case 53:
+                case commands.rmcFilter:
                     temp = RmcFilter;
                     break;
             }
@@ -1687,18 +1687,18 @@ namespace UtilitiesLibrary
             string temp = "";
             // A single payload serves four frames. The link level types and the RMC level types
             // differ only in category and type bytes.
-            switch (command)
+            switch ((commands)command)
             {
-                case 22:
+                case commands.linkUpLevelLeft:
                     temp = LinkUpLevelLeft;
                     break;
-                case 25:
+                case commands.linkUpLevelRight:
                     temp = LinkUpLevelRight;
                     break;
-                case 55:
+                case commands.rmcLevelLeft:
                     temp = RmcLevelLeft;
                     break;
-                case 56:
+                case commands.rmcLevelRight:
                     temp = RmcLevelRight;
                     break;
             }
@@ -1774,21 +1774,21 @@ namespace UtilitiesLibrary
             // The stored EQ id is the request id after any increment above, so it matches the id
             // inside the returned frame. An unmatched command number leaves both EQ ids unchanged
             // and returns an empty string.
-            switch (commandNumber)
+            switch ((commands)commandNumber)
             {
-                case 32:
+                case commands.linkUpEqLow:
                     temp = LinkUpEQLow;
                     EQLowId = requestId;
                     break;
-                case 33:
+                case commands.linkUpEqHigh:
                     temp = LinkUpEQHigh;
                     EQHighId = requestId;
                     break;
-                case 59:
+                case commands.eqLow:
                     temp = EQLow;
                     EQLowId = requestId;
                     break;
-                case 60:
+                case commands.eqHigh:
                     temp = EQHigh;
                     EQHighId = requestId;
                     break;
@@ -1959,162 +1959,163 @@ namespace UtilitiesLibrary
             payload25 = " " + "00";
 
             string message = "";
-            switch (command)
+            switch ((commands)command)
             {
-                case 1:
+                case commands.systemPowerUp:
                     message = SystemPowerUp;
                     break;
-                case 2:
+                case commands.systemPowerDown:
                     message = SystemPowerDown;
                     break;
-                case 3:
+                case commands.systemPowerLoss:
                     message = "Not a valid command for this function.";
                     break;
-                case 4:
+                case commands.systemFactReset:
                     message = SystemFactoryReset;
                     break;
-                case 5:
+                case commands.systemFirmDetach:
                     message = SystemFirmwareDetach;
                     break;
-                case 6:
+                case commands.systemDelay:
                     message = "Not a valid command for this function.";
                     break;
-                case 7:
+                case commands.systemLevel:
                     message = "Not a valid command for this function.";
                     break;
-                case 8:
+                case commands.systemAlign:
                     // This returns the align frame with a zero coefficient, because payload1..3
                     // were just cleared.
                     message = SystemAlign;
                     break;
-                case 9:
+                case commands.systemAck:
                     message = SystemAck;
                     break;
-                case 15:
+                case commands.linkHello:
                     message = LinkHello;
                     break;
-                case 16:
+                case commands.linkDataBoot:
                     message = "Not a valid command for this function.";
                     break;
-                case 17:
+                case commands.linkReadRmc:
                     message = LinkReadRMC;
                     break;
-                case 20:
+                case commands.linkReadLevelLeft:
                     message = LinkReadLevelLeft;
                     break;
-                case 23:
+                case commands.linkReadLevelRight:
                     message = LinkReadLevelRight;
                     break;
-                case 26:
+                case commands.linkReadRmcFilter:
                     message = LinkReadRMCFilter;
                     break;
-                case 27:
+                case commands.linkDataRmcFilter:
                     message = "Not a valid command for this function.";
                     break;
-                case 28:
+                case commands.linkUpRmcFilter:
                     message = "Not a valid command for this function.";
                     break;
-                case 29:
+                case commands.linkReadEq:
                     message = LinkReadEQ;
                     break;
-                case 30:
+                case commands.linkDataEq:
                     message = "Not a valid command for this function.";
                     break;
-                case 31:
+                case commands.linkUpEq:
                     message = LinkUpEQ;
                     break;
-                case 32:
+                case commands.linkUpEqLow:
                     message = "Not a valid command for this function.";
                     break;
-                case 33:
+                case commands.linkUpEqHigh:
                     message = "Not a valid command for this function.";
                     break;
-                case 34:
+                case commands.linkReadSub:
                     message = LinkReadSub;
                     break;
-                case 35:
+                case commands.linkDataSub:
                     message = "Not a valid command for this function.";
                     break;
-                case 36:
+                case commands.linkUpSub:
                     message = "Not a valid command for this function.";
                     break;
-                case 37:
+                case commands.linkReadSubXoverLP:
                     message = LinkReadSubXoverLP;
                     break;
-                case 38:
+                case commands.linkDataSubXoverLP:
                     message = "Not a valid command for this function.";
                     break;
-                case 39:
+                case commands.linkUPXoverLP:
                     message = "Not a valid command for this function.";
                     break;
-                case 40:
+                case commands.linkReadSubXoverHP:
                     message = LinkReadSubXoverHP;
                     break;
-                case 41:
+                case commands.linkDataSubXoverHP:
                     message = "Not a valid command for this function.";
                     break;
-                case 42:
+                case commands.linkUPXoverHP:
                     message = "Not a valid command for this function.";
                     break;
-                case 43:
+                case commands.linkReadMute:
                     message = LinkReadMute;
                     break;
-                case 44:
+                case commands.linkDataMute:
                     message = "Not a valid command for this function.";
                     break;
-                case 45:
+                case commands.linkUpMute:
                     message = LinkUpMute;
                     break;
-                case 46:
+                case commands.linkReadVolume:
                     message = LinkReadVolume;
                     break;
-                case 47:
+                case commands.linkDataVolume:
                     message = "Not a valid command for this function.";
                     break;
-                case 48:
+                case commands.linkEnd:
                     message = LinkEnd;
                     break;
-                case 49:
+                case commands.rmcEnable:
                     message = RmcEnable;
                     break;
-                case 50:
+                case commands.rmcStart:
                     message = RmcStart;
                     break;
-                case 51:
+                case commands.rmcCancel:
                     message = RmcCancel;
                     break;
-                case 52:
+                case commands.rmcEnd:
                     message = RmcEnd;
                     break;
-                case 53:
+                case commands.rmcFilter:
                     message = "Not a valid command for this function.";
                     break;
-                case 57:
+                case commands.rmcSolo:
                     message = RmcSolo;
                     break;
-                case 58:
+                case commands.eqEnable:
                     message = EQEnable;
                     break;
-                case 59:
+                case commands.eqLow:
                     message = "Not a valid command for this function.";
                     break;
-                case 60:
+                case commands.eqHigh:
                     message = "Not a valid command for this function.";
                     break;
-                case 61:
+                case commands.subEnable:
                     message = SubEnable;
                     break;
-                // The same frame as case 26.
-                case 62:
+                // The same frame as linkReadRmcFilter.
+                case commands.subgain:
                     message = LinkReadRMCFilter;
                     break;
-                case 64:
+                case commands.subPolarity:
                     message = SubPolarity;
                     break;
-                case 65:
+                case commands.muteEnable:
                     message = MuteEnable;
                     break;
-                // Gaps in the numbering, such as 10..14, 18, 19 and 63, fall through to here.
+                // Commands not listed, such as the NAK codes, systemWrite, linkDataRmc, linkUpRmc and
+                // subXover, fall through to here.
                 default:
                     message = "Not a valid command for this function.";
                     break;
@@ -2123,10 +2124,9 @@ namespace UtilitiesLibrary
             // number still consumes a request or attempt id.
             if (message == "Not a valid command for this function.")
             {
-                String temp = message;
                 // A blocking dialog on the calling thread. Callers must treat the empty return
                 // value as "nothing to send".
-                MessageBox.Show(temp + " " + command.ToString());
+                MessageBox.Show(message + " " + command.ToString());
                 message = "";
             }
             return message;

@@ -58,10 +58,7 @@ namespace UtilitiesLibrary
         linkUpMute = 0x2D,
         linkReadVolume = 0x2E,
         linkDataVolume = 0x2F,
-        /// <summary>
-        /// 0X30 is the same as 0x30; C# accepts either case of the hex prefix.
-        /// </summary>
-        linkEnd = 0X30,
+        linkEnd = 0x30,
         rmcEnable = 0x31,
         rmcStart = 0x32,
         rmcCancel = 0x33,
