@@ -222,7 +222,7 @@ Public Enum GenerationMode_e As UInt32
 End Enum
 
 ''' <summary>
-''' Bits of FilterDesign_c.FDPflags that the panel and ExecuteCommand test by number.
+''' Bits of FilterDesign_c.FDPflags that the panel and ExecuteCommand set and test.
 ''' </summary>
 Public Enum FilterDesignFlags As UInt32
     AutoStore = &H200
